@@ -1,0 +1,46 @@
+Imports System.ComponentModel
+Imports System.IO.Ports
+Imports System.Windows.Forms
+
+Public Class ComPortComboBox
+
+	Public Sub NumericalTextBox()
+		Call Me.InitializeComponent()
+	End Sub
+
+	Public Sub NumericalTextBox(ByVal IContainer As Object, ByVal container As Object)
+		Call container.Add(Me)
+		Call Me.InitializeComponent()
+	End Sub
+
+	Protected Overrides Sub OnCreateControl()
+		MyBase.OnCreateControl()
+
+		Dim currentSelectedIndex As Integer = Me.SelectedIndex
+
+		Me.Items.Clear()
+
+		Dim portNames As String() = SerialPort.GetPortNames
+
+		If portNames.Count > 0 Then
+			' Sorting numbers rather than strings puts COM2 before COM10; a name that is not "COM"
+			' plus digits makes Integer.Parse throw.
+			Dim portNumbers As Integer() = New Integer(portNames.Count - 1) {}
+			For action As Integer = 0 To portNames.Count - 1
+				portNumbers(action) = Integer.Parse(portNames(action).Replace("COM", String.Empty))
+			Next
+
+			Array.Sort(portNumbers)
+
+			For Each portNumber As Integer In portNumbers
+				Me.Items.Add("COM" & portNumber.ToString())
+			Next
+		End If
+
+
+		' Reapplied by position: if the port set changed, this may select a different port.
+		If currentSelectedIndex < Me.Items.Count Then
+			Me.SelectedIndex = currentSelectedIndex
+		End If
+	End Sub
+End Class
