@@ -2152,6 +2152,18 @@ Public Class clsStageControlSHOT
         End SyncLock
     End Function
 
+    Public Overrides Function LinearInterpolationNanometer(ByVal move_x As Integer, ByVal move_y As Integer) As Boolean
+        Return LinearInterpolationPulse(move_x / axis(0).PulseToNanometer, move_y / axis(1).PulseToNanometer)
+    End Function
+
+    Public Overrides Function LinearInterpolationMicrometer(ByVal move_x As Double, ByVal move_y As Double) As Boolean
+        Return LinearInterpolationPulse(move_x / axis(0).PulseToMicrometer, move_y / axis(1).PulseToMicrometer)
+    End Function
+
+    Public Overrides Function LinearInterpolationMillimeter(ByVal move_x As Double, ByVal move_y As Double) As Boolean
+        Return LinearInterpolationPulse(move_x / axis(0).PulseToMillimeter, move_y / axis(1).PulseToMillimeter)
+    End Function
+
     Public Overrides Function SetResolution(ByVal axisnum As Integer, ByVal value As Integer) As Boolean
         SyncLock lock_communication
             Try

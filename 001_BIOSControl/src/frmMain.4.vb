@@ -13,6 +13,11 @@ Partial Public Class frmMain
         Y
     End Enum
 
+    Public Enum Axis
+        X = 1
+        Y
+    End Enum
+
     Public Enum ColumnKinds
         Number
         X
@@ -76,13 +81,6 @@ Partial Public Class frmMain
         Dim Pos() As POSITION_PARAMETERS
         Dim comments() As Byte
     End Structure
-    ''' <summary>
-    ''' The first Pos element and the first comment byte are passed by reference, so the DLL gets
-    ''' the start of each array. Both arrays must hold at least arraycount entries, and
-    ''' InitializeMarkPositionArray sizes them to MAXDATANUM.
-    ''' </summary>
-    Public Declare Function Write_csvFile Lib "csvFile.dll" (ByRef positondata As MARK_PARAMETERS.POSITION_PARAMETERS, ByRef comment As Byte, ByVal arraycount As Integer, ByVal filepath As String, ByVal addwriteflag As Boolean) As Integer
-    Public Declare Function Read_csvFile Lib "csvFile.dll" (ByRef positondata As MARK_PARAMETERS.POSITION_PARAMETERS, ByRef comment As Byte, ByRef arraycount As Integer, ByVal filepath As String, ByVal maxdata As Integer) As Integer
 
     ' プリセットポジションパラメータ
     Public Structure PRESET_PARAMETERS
