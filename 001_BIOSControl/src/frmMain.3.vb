@@ -10,7 +10,7 @@ Partial Public Class frmMain
     ''' OK the accepted preset and mark data replace the form's copies and the grid is rebuilt from
     ''' them; on cancel the list is left as it is.
     ''' </summary>
-    Private Sub Button_Preset_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button_Preset_Click(sender As System.Object, e As System.EventArgs) Handles Button_Preset.Click
         Using dia As New frmPresetConfig
             dia.mStageParameters = Me.mStage
             ' Refreshed from the grid just before handing over, so the dialog sees the list's
@@ -36,7 +36,7 @@ Partial Public Class frmMain
     ''' The acquisition worker reads mAcquire on every pass, so settings cannot be replaced while it
     ''' runs.
     ''' </summary>
-    Private Sub Button_AcquireConfig_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button_AcquireConfig_Click(sender As System.Object, e As System.EventArgs) Handles Button_AcquireConfig.Click
         If Me.BW_Acquire.IsBusy = True Then
             Exit Sub
         End If
@@ -60,7 +60,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub Button_Acquire_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button_Acquire_Click(sender As System.Object, e As System.EventArgs) Handles Button_Acquire.Click
         ' The same button starts a run when idle and requests a stop while one is running.
         If Me.BW_Acquire.IsBusy = False Then
             ' An empty list is refused because the final index would be -1.
@@ -91,7 +91,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub dataGridViewTextBox_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub dataGridViewTextBox_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles DGV.KeyDown
         ' Delete removes the selected rows; Escape only clears the selection.
         Select Case e.KeyData
             Case Keys.Delete
@@ -105,7 +105,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub DataGridView_Sorted(sender As Object, e As System.EventArgs)
+    Private Sub DataGridView_Sorted(sender As Object, e As System.EventArgs) Handles DGV.Sorted
         ' Rebuilds mMark in the grid's new row order, so mMark.Pos(i) and row i refer to the same
         ' position. Acquisition moves to mMark.Pos(current_index) and highlights row
         ' current_index, so the two must stay aligned.
@@ -139,7 +139,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_XYStageStatus_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub BW_XYStageStatus_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BW_StageStatus.DoWork
         ' Polls about every 10 ms and reports each good read so the labels update on the UI
         ' thread. A failed read counts as an error only while the port is open, so closing the
         ' port ends polling quietly.
@@ -159,7 +159,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_XYStageStatus_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs)
+    Private Sub BW_XYStageStatus_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BW_StageStatus.ProgressChanged
         ' Runs on the UI thread through ReportProgress, so the form's labels can be set here.
         Me.Label_PositionX.Text = Format(Stage.GetPositionMillimeter(Axis.X), mStage.current_position_format_type)
         Me.Label_PositionY.Text = Format(Stage.GetPositionMillimeter(Axis.Y), mStage.current_position_format_type)
@@ -189,7 +189,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_XYStageStatus_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub BW_XYStageStatus_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BW_StageStatus.RunWorkerCompleted
         ' A message is shown only when polling stopped on a failed read, not when it was cancelled
         ' by a disconnect.
         If Me.mStage.status_errorstop_flag = True Then CreateErrorMessage(Me.Stage.LastErrorMessage)
@@ -201,7 +201,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_Acquire_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub BW_Acquire_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BW_Acquire.DoWork
         ' Each pass runs one step of AcquireProc. The state, the completion flag and the error
         ' text are passed ByRef and updated in place.
         While BW_Acquire.CancellationPending = False
@@ -223,7 +223,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_Acquire_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs)
+    Private Sub BW_Acquire_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BW_Acquire.ProgressChanged
         ' Highlights the row being moved to, and clears the highlight while the next step is
         ' decided.
         Select Case Me.mAcquire.state
@@ -239,7 +239,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_Acquire_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub BW_Acquire_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BW_Acquire.RunWorkerCompleted
         ' Checked in this order, so an error is reported even if a stop or completion was also
         ' flagged. EndAcquire runs before each modal message box.
         If Me.mAcquire.errorstop_flag = True Then

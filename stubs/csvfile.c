@@ -1,0 +1,78 @@
+/*
+ * Stand-in for csvFile.dll, the native library that frmMain's Read_csvFile and
+ * Write_csvFile declare; the original is not available here. Mono loads this as
+ * libcsvFile.so. One list entry per line: number,X,Y,comment. positondata points at the
+ * first frmMain.MARK_PARAMETERS.POSITION_PARAMETERS (Integer, Double, Double: 24 bytes),
+ * comment at the first byte of COMMENTLENGTH (32) Shift-JIS bytes per entry, cut at the
+ * first zero byte. Success is Visual Basic's True (-1), failure 0.
+ */
+#define _GNU_SOURCE
+#include <locale.h>
+#include <stdio.h>
+#include <stdlib.h>
+#include <string.h>
+
+#define COMMENTLENGTH 32
+#define VB_TRUE (-1)
+
+struct position {
+    int number;
+    double x;
+    double y;
+};
+
+int Write_csvFile(struct position *positondata, unsigned char *comment, int arraycount,
+                  const char *filepath, int addwriteflag)
+{
+    locale_t c = newlocale(LC_NUMERIC_MASK, "C", (locale_t)0), old = uselocale(c);
+    FILE *f = fopen(filepath, addwriteflag ? "a" : "w");
+    int ok = f != NULL;
+
+    for (int i = 0; ok && i < arraycount; i++) {
+        const unsigned char *text = comment + (size_t)i * COMMENTLENGTH;
+        size_t n = strnlen((const char *)text, COMMENTLENGTH);
+        ok = fprintf(f, "%d,%.6f,%.6f,", positondata[i].number, positondata[i].x, positondata[i].y) > 0
+             && fwrite(text, 1, n, f) == n && fputs("\r\n", f) >= 0;
+    }
+    if (f && fclose(f) != 0)
+        ok = 0;
+    uselocale(old);
+    freelocale(c);
+    return ok ? VB_TRUE : 0;
+}
+
+int Read_csvFile(struct position *positondata, unsigned char *comment, int *arraycount,
+                 const char *filepath, int maxdata)
+{
+    locale_t c = newlocale(LC_NUMERIC_MASK, "C", (locale_t)0), old = uselocale(c);
+    FILE *f = fopen(filepath, "r");
+    char line[1024];
+    int count = 0, ok = f != NULL;
+
+    while (ok && count < maxdata && fgets(line, sizeof line, f)) {
+        struct position p;
+        int used = 0;
+        line[strcspn(line, "\r\n")] = '\0';
+        if (!line[0])
+            continue;
+        if (sscanf(line, "%d,%lf,%lf,%n", &p.number, &p.x, &p.y, &used) < 3 || !used) {
+            ok = 0;
+            break;
+        }
+        unsigned char *slot = comment + (size_t)count * COMMENTLENGTH;
+        size_t n = strlen(line + used);
+        if (n > COMMENTLENGTH - 1)
+            n = COMMENTLENGTH - 1;
+        memset(slot, 0, COMMENTLENGTH);
+        memcpy(slot, line + used, n);
+        positondata[count++] = p;
+    }
+    if (f)
+        fclose(f);
+    uselocale(old);
+    freelocale(c);
+    if (!ok)
+        return 0;
+    *arraycount = count;
+    return VB_TRUE;
+}
