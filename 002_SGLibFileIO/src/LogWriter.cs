@@ -167,7 +167,9 @@ namespace SGLib.FileIO
                 }
             }
 
-            writeTask.Wait();
+            // At process exit the write task no longer runs, so waiting for it would never end.
+            if (!Environment.HasShutdownStarted)
+                writeTask.Wait();
         }
 
         private void WriteProc()

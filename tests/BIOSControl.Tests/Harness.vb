@@ -1,0 +1,128 @@
+Imports System.IO
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the stand-ins' folder, the program's ini file, pumping the UI thread and
+''' answering the modal windows that a handler opens.
+''' </summary>
+Friend Module Harness
+    Friend ReadOnly StubDir As String = FindStubDir()
+    Friend ReadOnly ProgramDir As String = Path.GetDirectoryName(GetType(frmMain).Assembly.Location)
+    Friend ReadOnly IniPath As String = Path.Combine(ProgramDir, "BIOSControl_Setting2.ini")
+
+    Private Function FindStubDir() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(dir, "stubs", "build"))
+            dir = Path.GetDirectoryName(dir)
+        Loop
+        Return Path.Combine(dir, "stubs", "build")
+    End Function
+
+    ''' <summary>Writes the program's ini file: [XYStage] with the given key=value lines.</summary>
+    Friend Sub WriteIni(ParamArray lines() As String)
+        File.WriteAllText(IniPath, "[XYStage]" & vbLf & String.Join(vbLf, lines) & vbLf)
+    End Sub
+
+    ''' <summary>Pumps the UI thread until the condition holds; False after the timeout.</summary>
+    Friend Function WaitFor(condition As Func(Of Boolean), Optional timeoutMs As Integer = 10000) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do Until condition()
+            If sw.ElapsedMilliseconds > timeoutMs Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>Reads a private or friend field of the program's forms.</summary>
+    Friend Function Field(Of T)(target As Object, name As String) As T
+        Return CType(target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(target), T)
+    End Function
+
+    ''' <summary>Calls a private method of the program's forms.</summary>
+    Friend Function Invoke(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    ''' <summary>Opens the main window as the program does, with a display of message boxes answered.</summary>
+    Friend Function OpenMain(Optional ui As Dialogs = Nothing) As frmMain
+        Dim main As frmMain = Global.BIOSControl.My.MyProject.Forms.frmMain
+        If ui Is Nothing Then ui = New Dialogs()
+        ui.Run(Sub() main.Show())
+        Return main
+    End Function
+
+    Friend Sub CloseMain(main As frmMain)
+        Dim ui As New Dialogs()
+        ui.Run(Sub() main.Close())
+    End Sub
+End Module
+
+''' <summary>
+''' Answers, in order, the modal windows that open while an action runs: message boxes have their
+''' text recorded, and each gets the next answer; with none left a message box is closed with OK
+''' and a dialog with Cancel, so no test waits on a window.
+''' </summary>
+Friend Class Dialogs
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private ReadOnly seen As New HashSet(Of Form)
+
+    Public Sub New(ParamArray answerList() As Action(Of Form))
+        For Each a In answerList
+            answers.Enqueue(a)
+        Next
+    End Sub
+
+    Public Shared ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
+    Public Shared ReadOnly No As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.No
+
+    Public Sub Run(action As Action)
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, AddressOf Answer
+            timer.Start()
+            action()
+            Application.DoEvents()
+        End Using
+    End Sub
+
+    Private Sub Answer(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Modal OrElse Not f.Visible OrElse seen.Contains(f) Then Continue For
+            seen.Add(f)
+            Dim isMessage As Boolean = f.GetType().Name = "MessageBoxForm"
+            If isMessage Then Messages.Add(Harness.Field(Of String)(f, "msgbox_text"))
+            Dim a As Action(Of Form)
+            If answers.Count > 0 Then
+                a = answers.Dequeue()
+            ElseIf isMessage Then
+                a = Sub(x) x.DialogResult = DialogResult.OK
+            Else
+                a = Sub(x) x.DialogResult = DialogResult.Cancel
+            End If
+            f.BeginInvoke(a, f)
+        Next
+    End Sub
+End Class
+
+''' <summary>The controller stand-in (stubs/stagesim) on a pseudo-terminal linked at Device.</summary>
+Friend Class Controller
+    Implements IDisposable
+
+    Public ReadOnly Device As String
+    Private ReadOnly sim As Process
+
+    Public Sub New(family As String, Optional device As String = "/tmp/bioscontrol-test-tty", Optional limitPulses As Integer = 10000000)
+        Me.Device = device
+        sim = Process.Start(New ProcessStartInfo(Path.Combine(StubDir, "stagesim"),
+                                                 $"-f {family} -l {limitPulses} {device}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        sim.StandardOutput.ReadLine()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not sim.HasExited Then sim.Kill()
+        sim.WaitForExit()
+    End Sub
+End Class
