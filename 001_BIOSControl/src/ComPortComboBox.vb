@@ -24,16 +24,19 @@ Public Class ComPortComboBox
 
 		If portNames.Count > 0 Then
 			' Sorting numbers rather than strings puts COM2 before COM10; a name that is not "COM"
-			' plus digits makes Integer.Parse throw.
+			' plus digits, such as a device path, is listed as it is.
 			Dim portNumbers As Integer() = New Integer(portNames.Count - 1) {}
 			For action As Integer = 0 To portNames.Count - 1
-				portNumbers(action) = Integer.Parse(portNames(action).Replace("COM", String.Empty))
+				If Not Integer.TryParse(portNames(action).Replace("COM", String.Empty), portNumbers(action)) Then
+					Me.Items.Add(portNames(action))
+					portNumbers(action) = -1
+				End If
 			Next
 
 			Array.Sort(portNumbers)
 
 			For Each portNumber As Integer In portNumbers
-				Me.Items.Add("COM" & portNumber.ToString())
+				If portNumber >= 0 Then Me.Items.Add("COM" & portNumber.ToString())
 			Next
 		End If
 

@@ -20,7 +20,9 @@ Partial Public Class frmMain
             SetCurrentPositionFormat()
             SetDriveValueFormat()
             ' コントローラが forciaFC-8mc,SC-8mcならば，分割数のセット
-            Select Case mStage.controller_model
+            ' The model is taken from the stage class, since the device dialog may have just
+            ' created one for a model that mStage does not hold yet.
+            Select Case Me.Stage.ControllerModel
                 ' Only the default controller model gets the split number; other models skip it.
                 Case STAGE_CONTROLLER_MODEL_DEFAULT
                     If SetSplitNum() = False Then
