@@ -1,16 +1,27 @@
 /*
- * Stand-in shim for the modem-line ioctls on a pseudo-terminal. Mono's SerialPort.Open
- * sets DTR and RTS with TIOCMBIS/TIOCMBIC and reads the lines with TIOCMGET; a pty
- * refuses these, so opening the controller stand-in's terminal would fail. Loaded with
- * LD_PRELOAD, this answers them for a terminal that refuses them: set and clear succeed,
- * and the read reports CTS, DSR and carrier up. Every other ioctl goes to libc.
+ * Stand-in shim that lets Mono's SerialPort use a pseudo-terminal, such as the one of the
+ * controller stand-in, as if it were a serial line. Loaded with LD_PRELOAD. On a pty:
+ * - the modem-line ioctls TIOCMBIS/TIOCMBIC (set and clear DTR, RTS) succeed and TIOCMGET
+ *   reports CTS, DSR and carrier up; a pty refuses them, and SerialPort.Open would fail;
+ * - tcsetattr succeeds when the only refusal is that a pty keeps 8 data bits and no parity
+ *   (glibc reports that as EINVAL), so every data bits and parity setting can be opened.
+ * Everything else, and every other device, goes to libc unchanged.
  */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <errno.h>
 #include <stdarg.h>
 #include <sys/ioctl.h>
-#include <unistd.h>
+#include <sys/stat.h>
+#include <sys/sysmacros.h>
+#include <termios.h>
+
+static int is_pty(int fd)
+{
+    struct stat st;
+    return fstat(fd, &st) == 0 && S_ISCHR(st.st_mode) &&
+           major(st.st_rdev) >= 136 && major(st.st_rdev) <= 143;
+}
 
 int ioctl(int fd, unsigned long request, ...)
 {
@@ -25,11 +36,23 @@ int ioctl(int fd, unsigned long request, ...)
     if (!real_ioctl)
         real_ioctl = (int (*)(int, unsigned long, ...))dlsym(RTLD_NEXT, "ioctl");
     ret = real_ioctl(fd, request, arg);
-    if (ret == -1 && (errno == ENOTTY || errno == EINVAL) && isatty(fd) &&
-        (request == TIOCMBIS || request == TIOCMBIC || request == TIOCMGET)) {
+    if (ret == -1 && (request == TIOCMBIS || request == TIOCMBIC || request == TIOCMGET) && is_pty(fd)) {
         if (request == TIOCMGET)
             *(int *)arg = TIOCM_CTS | TIOCM_DSR | TIOCM_CAR;
         return 0;
     }
+    return ret;
+}
+
+int tcsetattr(int fd, int action, const struct termios *t)
+{
+    static int (*real_tcsetattr)(int, int, const struct termios *);
+    int ret;
+
+    if (!real_tcsetattr)
+        real_tcsetattr = (int (*)(int, int, const struct termios *))dlsym(RTLD_NEXT, "tcsetattr");
+    ret = real_tcsetattr(fd, action, t);
+    if (ret == -1 && errno == EINVAL && is_pty(fd))
+        return 0;
     return ret;
 }

@@ -121,8 +121,76 @@ Friend Class Controller
         sim.StandardOutput.ReadLine()
     End Sub
 
+    ''' <summary>The stand-in's own status line, asked for on a port of the test's.</summary>
+    Public Function Status() As String
+        Using port As New IO.Ports.SerialPort(Device) With {.ReadTimeout = 2000, .NewLine = vbCrLf}
+            port.Open()
+            port.WriteLine("Q:")
+            Return port.ReadLine()
+        End Using
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not sim.HasExited Then sim.Kill()
         sim.WaitForExit()
+    End Sub
+End Class
+
+''' <summary>
+''' A pseudo-terminal that plays the controller with set replies: each line the program sends is
+''' kept in Received and answered with the next reply, if any.
+''' </summary>
+Friend Class ScriptedLine
+    Implements IDisposable
+
+    Private Declare Function posix_openpt Lib "libc" (ByVal flags As Integer) As Integer
+    Private Declare Function grantpt Lib "libc" (ByVal fd As Integer) As Integer
+    Private Declare Function unlockpt Lib "libc" (ByVal fd As Integer) As Integer
+    Private Declare Function ptsname Lib "libc" (ByVal fd As Integer) As IntPtr
+    Private Declare Function read Lib "libc" (ByVal fd As Integer, ByVal buf As Byte(), ByVal count As IntPtr) As IntPtr
+    Private Declare Function write Lib "libc" (ByVal fd As Integer, ByVal buf As Byte(), ByVal count As IntPtr) As IntPtr
+    Private Declare Function close Lib "libc" (ByVal fd As Integer) As Integer
+
+    Public ReadOnly Device As String
+    Public ReadOnly Received As New Concurrent.ConcurrentQueue(Of String)
+    Private ReadOnly replies As New Concurrent.ConcurrentQueue(Of String)
+    Private ReadOnly master As Integer
+
+    Public Sub New()
+        master = posix_openpt(&H102)     ' O_RDWR | O_NOCTTY
+        grantpt(master)
+        unlockpt(master)
+        Device = Runtime.InteropServices.Marshal.PtrToStringAnsi(ptsname(master))
+        Dim reader As New Threading.Thread(AddressOf Answer) With {.IsBackground = True}
+        reader.Start()
+    End Sub
+
+    Public Sub Reply(ParamArray lines() As String)
+        For Each l In lines
+            replies.Enqueue(l)
+        Next
+    End Sub
+
+    Private Sub Answer()
+        Dim line As New Text.StringBuilder()
+        Dim one(0) As Byte
+        Do While read(master, one, New IntPtr(1)).ToInt32() = 1
+            Dim b As Integer = one(0)
+            If b <> 13 AndAlso b <> 10 Then
+                line.Append(ChrW(b))
+            ElseIf line.Length > 0 Then
+                Received.Enqueue(line.ToString())
+                line.Clear()
+                Dim r As String = Nothing
+                If replies.TryDequeue(r) Then
+                    Dim bytes = Text.Encoding.ASCII.GetBytes(r & vbCrLf)
+                    write(master, bytes, New IntPtr(bytes.Length))
+                End If
+            End If
+        Loop
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        close(master)
     End Sub
 End Class
