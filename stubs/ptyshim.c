@@ -4,7 +4,9 @@
  * - the modem-line ioctls TIOCMBIS/TIOCMBIC (set and clear DTR, RTS) succeed and TIOCMGET
  *   reports CTS, DSR and carrier up; a pty refuses them, and SerialPort.Open would fail;
  * - tcsetattr succeeds when the only refusal is that a pty keeps 8 data bits and no parity
- *   (glibc reports that as EINVAL), so every data bits and parity setting can be opened.
+ *   (glibc reports that as EINVAL), so every data bits and parity setting can be opened;
+ * - tcflush of the output queue (DiscardOutBuffer) does nothing: what was written has already
+ *   reached the other end, and flushing would drop commands the stand-in has not read yet.
  * Everything else, and every other device, goes to libc unchanged.
  */
 #define _GNU_SOURCE
@@ -55,4 +57,15 @@ int tcsetattr(int fd, int action, const struct termios *t)
     if (ret == -1 && errno == EINVAL && is_pty(fd))
         return 0;
     return ret;
+}
+
+int tcflush(int fd, int queue)
+{
+    static int (*real_tcflush)(int, int);
+
+    if (!real_tcflush)
+        real_tcflush = (int (*)(int, int))dlsym(RTLD_NEXT, "tcflush");
+    if (queue == TCOFLUSH && is_pty(fd))
+        return 0;
+    return real_tcflush(fd, queue);
 }

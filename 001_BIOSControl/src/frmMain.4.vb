@@ -561,13 +561,14 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' This works on the last digit of value.ToString. A 1 to 4 becomes 0 and a 6 to 9 becomes 5.
-    ''' For example, 12.3457 becomes 12.3455 and 12.3452 becomes 12.345, while 0 and 5 are kept. The
-    ''' result is parsed back from the string.
+    ''' This works on the last digit of the value written with five decimals, the 0.01 um place of a
+    ''' value in mm. A 1 to 4 becomes 0 and a 6 to 9 becomes 5, for 0.05 um steps. For example,
+    ''' 12.34567 becomes 12.34565 and 12.34562 becomes 12.3456, while 0 and 5 are kept, so 12.3 stays.
+    ''' The result is parsed back from the string.
     ''' </summary>
     Private Sub TrimMinmumValue(ByRef value As Double)
         Dim valuestr As String
-        Dim tmp As String = value.ToString
+        Dim tmp As String = value.ToString("F5")
         Dim length As Integer = tmp.Length
         Dim value_int As Integer = Mid(tmp, length, 1)
         valuestr = ""

@@ -1282,11 +1282,11 @@ Public Class frmPresetConfig
     End Sub
     Private Sub TrimMinmumValue(ByRef value As Double)
 
-        Dim str_dat As String = value.ToString
+        Dim str_dat As String = value.ToString("F5")
         Dim _length As Integer = str_dat.Length
-        ' Only the last character of the value's string form is examined. A digit of 1 to 4
-        ' becomes 0 and 6 to 9 becomes 5. For example, 1.23457 becomes 1.23455, and 1.23452
-        ' becomes 1.2345.
+        ' Only the last character of the value written with five decimals is examined. A digit of
+        ' 1 to 4 becomes 0 and 6 to 9 becomes 5. For example, 1.23457 becomes 1.23455, 1.23452
+        ' becomes 1.2345, and 1.2 stays.
         Dim str As Integer = CInt(Mid(str_dat, _length, 1))
         Dim trimmed_str As String = ""
 

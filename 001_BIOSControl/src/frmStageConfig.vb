@@ -406,16 +406,16 @@ Public Class frmStageConfig
         NTextBox_LimitMinY.TextDouble = Ymin
     End Sub
     ''' <summary>
-    ''' Snaps the last printed digit to a 0.05 step: 1 to 4 become 0, 6 to 9 become 5, and 0 or 5
-    ''' stay. Example: 12.3457 gives 12.3455, and -40.0003 gives -40. It works on the shortest
-    ''' printed form, not a fixed decimal place, so 12.3 becomes 12.
+    ''' Snaps the fifth decimal (0.01 um of a value in mm) to a 0.05 um step: 1 to 4 become 0, 6 to
+    ''' 9 become 5, and 0 or 5 stay. Example: 12.34567 gives 12.34565, and -40.00003 gives -40. It
+    ''' works on a fixed decimal place, so 12.3 stays 12.3.
     ''' </summary>
     Private Sub TrimMinmumValue(ByRef value As Double)
         Dim dColumn As Integer
         Dim StrValue As String
         Dim ChrValue As String
 
-        StrValue = value.ToString
+        StrValue = value.ToString("F5")
         dColumn = StrValue.Length
 
         Dim nValue As Integer

@@ -3,17 +3,6 @@ Imports System.IO
 ''' <summary>Jobs 2, 3 and 4 on the controller stand-in: status display, exit, device settings.</summary>
 Public Class DeviceTests
 
-    Private Shared Function Model(family As String) As String
-        Return If(family = "shot", "SHOT-702 / SHOT-302GS", "FC-401G")
-    End Function
-
-    Private Shared Function OpenConnected(sim As Controller, family As String, ParamArray more() As String) As frmMain
-        WriteIni({"AutoConnectFlag=1", "DeviceName=" & Model(family), "COMPortName=" & sim.Device}.Concat(more).ToArray())
-        Dim main = OpenMain()
-        Assert.True(main.StageControlClass.IsOpen)
-        Return main
-    End Function
-
     <Theory>
     <InlineData("shot")>
     <InlineData("fc")>
@@ -86,7 +75,7 @@ Public Class DeviceTests
                     texts.Add(d.Button_Connect.Text & " " & d.Label_IsConnect.Text)
                     d.Button_Connect.PerformClick()
                     accel = {d.NTextBox_Acceltime.MinValue, d.NTextBox_Acceltime.MaxValue}
-                    d.NTextBox_LimitMaxX.Text = "12.3457"
+                    d.NTextBox_LimitMaxX.Text = "12.34567"
                     d.CheckBox_AutoConnection.Checked = True
                     d.Button_Fixed.PerformClick()
                 End Sub)
@@ -110,10 +99,10 @@ Public Class DeviceTests
                 End With
                 If family = "shot" Then
                     Assert.Equal({0.0, 1000.0}, accel)
-                    Assert.Equal(12.3457, p.stroke_limit_Xmax)
+                    Assert.Equal(12.34567, p.stroke_limit_Xmax)
                 Else
                     Assert.Equal({10.0, 2000.0}, accel)
-                    Assert.Equal(12.3455, p.stroke_limit_Xmax)
+                    Assert.Equal(12.34565, p.stroke_limit_Xmax, 6)
                     Assert.Equal("0.05", p.resolution)
                 End If
                 Assert.Equal(p.stroke_limit_Xmax, main.StageControlClass.GetStrokeLimitMaxMillimeter(1), 4)

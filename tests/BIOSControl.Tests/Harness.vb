@@ -54,6 +54,23 @@ Friend Module Harness
         Return main
     End Function
 
+    Friend Function Model(family As String) As String
+        Return If(family = "shot", "SHOT-702 / SHOT-302GS", "FC-401G")
+    End Function
+
+    ''' <summary>Opens the main window auto-connected to the stand-in, with more ini lines.</summary>
+    Friend Function OpenConnected(sim As Controller, family As String, ParamArray more() As String) As frmMain
+        WriteIni({"AutoConnectFlag=1", "DeviceName=" & Model(family), "COMPortName=" & sim.Device}.Concat(more).ToArray())
+        Dim main = OpenMain()
+        Assert.True(main.StageControlClass.IsOpen)
+        Return main
+    End Function
+
+    ''' <summary>Raises a control's event as a user's mouse or key would, through its On... method.</summary>
+    Friend Sub Raise(control As Control, onEvent As String, e As EventArgs)
+        control.GetType().GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(control, {e})
+    End Sub
+
     Friend Sub CloseMain(main As frmMain)
         Dim ui As New Dialogs()
         ui.Run(Sub() main.Close())
