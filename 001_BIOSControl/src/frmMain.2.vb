@@ -988,13 +988,14 @@ Partial Public Class frmMain
         If BW_Acquire.IsBusy = True Then Exit Sub
 
         ' The row is added before the limit check, so dgvRowCount includes it. The check fires
-        ' when this new row takes the count past MAXDATANUM.
+        ' when this new row takes the count past MAXDATANUM, and the row is taken out again.
         DGV.Rows.Add()
 
         dgvRowCount = DGV.RowCount
         dgvRowLastIndex = dgvRowCount - 1
 
         If dgvRowCount > MAXDATANUM Then
+            DGV.Rows.RemoveAt(dgvRowLastIndex)
             msg = "登録上限数【 MAX：1000 】を超過しています。" + vbNewLine
             Call CreateErrorMessage(msg)
             Exit Sub

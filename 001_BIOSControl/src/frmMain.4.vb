@@ -387,6 +387,9 @@ Partial Public Class frmMain
                                 mMark.Pos(index2).Y = DGV.Item(kind, index2).Value
                             Case ColumnKinds.Comments
                                 Dim tmp As String = DGV.Item(kind, index2).Value
+                                ' The slot is cleared first, so a shorter edited comment leaves no
+                                ' bytes of the one before it.
+                                Array.Clear(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
                                 System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(tmp, 0, tmp.Length, mMark.comments, index2 * COMMENTLENGTH)
                         End Select
                     Next

@@ -38,7 +38,11 @@ Friend Module Harness
 
     ''' <summary>Reads a private or friend field of the program's forms.</summary>
     Friend Function Field(Of T)(target As Object, name As String) As T
-        Return CType(target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(target), T)
+        Dim type As Type = target.GetType()
+        Do Until type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance) IsNot Nothing
+            type = type.BaseType
+        Loop
+        Return CType(type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(target), T)
     End Function
 
     ''' <summary>Calls a private method of the program's forms.</summary>
@@ -95,6 +99,15 @@ Friend Class Dialogs
 
     Public Shared ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
     Public Shared ReadOnly No As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.No
+
+    ''' <summary>Answers an open or save file dialog with the file's path.</summary>
+    Public Shared Function FilePath(path As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim owner = Harness.Field(Of Object)(f, "owner")
+                   Harness.Field(Of ComboBox)(owner, "fileNameComboBox").Text = path
+                   Harness.Field(Of Button)(owner, "openSaveButton").PerformClick()
+               End Sub
+    End Function
 
     Public Sub Run(action As Action)
         Using timer As New Timer With {.Interval = 50}
