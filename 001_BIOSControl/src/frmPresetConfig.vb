@@ -269,7 +269,8 @@ Public Class frmPresetConfig
 
             result = MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "注意")
 
-            If result <> MsgBoxResult.Yes Then Exit Sub
+            ' The button's DialogResult would close the dialog; it stays open instead.
+            If result <> MsgBoxResult.Yes Then Me.DialogResult = DialogResult.None : Exit Sub
         End If
 
         CreateListDataforWellPrate()
@@ -281,6 +282,7 @@ Public Class frmPresetConfig
             msg = "未選択状態です。" & vbCrLf
             MsgBox(msg, MsgBoxStyle.Exclamation, "注意")
 
+            Me.DialogResult = DialogResult.None
             Exit Sub
 
         End If
@@ -893,9 +895,9 @@ Public Class frmPresetConfig
             Dim num As Integer, n As Integer
 
             For num = 0 To wellnum_y - 1
-                ' Row index 0 gives "A", 7 gives "H" and 15 gives "P". The two-letter branch is
-                ' reached only from index 25, beyond the 16 rows of the largest plate.
-                n = (num + 1) \ 26
+                ' Row index 0 gives "A", 7 gives "H", 15 gives "P" and 25 "Z". The two-letter branch
+                ' is reached only from index 26 ("AA"), beyond the 16 rows of the largest plate.
+                n = num \ 26
                 Dim m As Integer = (num Mod 26) + 1
                 Dim alphabet_2digits As String
                 If n <> 0 Then
@@ -1076,8 +1078,9 @@ Public Class frmPresetConfig
                         System.Text.Encoding.GetEncoding("Shift-JIS")
                     ' Each address gets a 32-byte slot in mMark.comments, at byte offset
                     ' counter*32. mMark.Pos and mMark.comments must be large enough for every
-                    ' selected well; for 384 wells that is 384 entries and 12288 bytes. Bytes
-                    ' after the address inside a slot are not cleared here.
+                    ' selected well; for 384 wells that is 384 entries and 12288 bytes. The slot
+                    ' is cleared first, so no bytes of an earlier, longer comment stay behind.
+                    Array.Clear(mMark.comments, counter * 32, 32)
                     ascii.GetBytes(address, _
                                      0, _
                                        address.Length, _
@@ -1124,7 +1127,7 @@ Public Class frmPresetConfig
         For i = 0 To well_num_y - 1
             For j = 0 To well_num_x - 1
                 ' Same row lettering as the drawn labels, so ImgMatrix(7, 11) gets "H-12".
-                n = (i + 1) \ 26
+                n = i \ 26
                 m = (i Mod 26) + 1
                 If n <> 0 Then
                     alphabet_2digits = String.Format("{0:c}{1:c}", Chr(&H40 + n), Chr(&H40 + m))
