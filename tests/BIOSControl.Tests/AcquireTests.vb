@@ -3,12 +3,7 @@ Public Class AcquireTests
 
     Private Shared Function Open(sim As Controller, ParamArray xy() As Double) As frmMain
         Dim main = OpenConnected(sim, "shot", "SpeedXY=5000")
-        For i = 0 To xy.Length - 1 Step 2
-            Dim x = xy(i), y = xy(i + 1)
-            main.StageControlClass.AbsoluteDriveAllMillimeter({x, y})
-            Assert.True(WaitFor(Function() Not main.StageControlClass.IsBusy AndAlso main.Label_PositionX.Text = x.ToString("0.0000") AndAlso main.Label_PositionY.Text = y.ToString("0.0000")))
-            main.Button_Mark.PerformClick()
-        Next
+        MarkAt(main, xy)
         Return main
     End Function
 
@@ -85,16 +80,12 @@ Public Class AcquireTests
     <Fact>
     Public Sub StopEndsAnEndlessRunAndAnEmptyListIsRefused()
         Using sim As New Controller("shot")
-            WriteIni("AutoConnectFlag=1", "COMPortName=" & sim.Device)
-            Dim main = OpenMain()
+            Dim main = Open(sim)
             Try
                 Dim ui As New Dialogs()
                 ui.Run(Sub() main.Button_Acquire.PerformClick())
                 Assert.Equal({"座標リストが未登録です。" & vbCrLf}, ui.Messages)
-                main.Button_Mark.PerformClick()
-                main.StageControlClass.AbsoluteDriveAllMillimeter({0.2, 0})
-                Assert.True(WaitFor(Function() Not main.StageControlClass.IsBusy AndAlso main.Label_PositionX.Text = "0.2000"))
-                main.Button_Mark.PerformClick()
+                MarkAt(main, 0, 0, 0.2, 0)
                 SetConditions(main, 50, 1, True)
                 ui = New Dialogs()
                 ui.Run(Sub()

@@ -75,6 +75,16 @@ Friend Module Harness
         control.GetType().GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(control, {e})
     End Sub
 
+    ''' <summary>Drives to each position (x, y pairs, 0.1 um resolution) and marks it.</summary>
+    Friend Sub MarkAt(main As frmMain, ParamArray xy() As Double)
+        For i = 0 To xy.Length - 1 Step 2
+            Dim x = xy(i), y = xy(i + 1)
+            main.StageControlClass.AbsoluteDriveAllMillimeter({x, y})
+            Assert.True(WaitFor(Function() main.Label_PositionX.Text = x.ToString("0.0000") AndAlso main.Label_PositionY.Text = y.ToString("0.0000") AndAlso Not main.StageControlClass.IsBusy))
+            main.Button_Mark.PerformClick()
+        Next
+    End Sub
+
     Friend Sub CloseMain(main As frmMain)
         Dim ui As New Dialogs()
         ui.Run(Sub() main.Close())

@@ -7,16 +7,6 @@ Public Class ListTests
         Return OpenConnected(sim, "shot", "SpeedXY=5000")
     End Function
 
-    ''' <summary>Drives to each position and marks it.</summary>
-    Private Shared Sub MarkAt(main As frmMain, ParamArray xy() As Double)
-        For i = 0 To xy.Length - 1 Step 2
-            Dim x = xy(i), y = xy(i + 1)
-            main.StageControlClass.AbsoluteDriveAllMillimeter({x, y})
-            Assert.True(WaitFor(Function() main.Label_PositionX.Text = x.ToString("0.0000") AndAlso main.Label_PositionY.Text = y.ToString("0.0000") AndAlso Not main.StageControlClass.IsBusy))
-            main.Button_Mark.PerformClick()
-        Next
-    End Sub
-
     Private Shared Function Rows(main As frmMain) As String()
         Return main.DGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray()
     End Function

@@ -159,7 +159,7 @@ Public Class MotionTests
                 AssertAt(main, 1, 0.1)
                 main.NTextBox_Xabs.TextDouble = -1
                 main.Button_XYabs.PerformClick()
-                Threading.Thread.Sleep(300)
+                Threading.Thread.Sleep(600)
                 main.Button_Stop.PerformClick()
                 Dim stage = main.StageControlClass
                 Assert.True(WaitFor(Function() Not stage.IsBusy))
