@@ -2,7 +2,7 @@
 Public Class AcquireTests
 
     Private Shared Function Open(sim As Controller, ParamArray xy() As Double) As frmMain
-        Dim main = OpenConnected(sim, "shot", "SpeedXY=5000")
+        Dim main = OpenConnected(sim, sim.Family, "SpeedXY=5000", "Resolution=0.1")
         MarkAt(main, xy)
         Return main
     End Function
@@ -48,9 +48,11 @@ Public Class AcquireTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub StartVisitsEveryRowInOrderForTheRunCount()
-        Using sim As New Controller("shot")
+    <Theory>
+    <InlineData("shot")>
+    <InlineData("fc")>
+    Public Sub StartVisitsEveryRowInOrderForTheRunCount(family As String)
+        Using sim As New Controller(family)
             Dim main = Open(sim, 0.1, 0.1, 0.3, -0.1, -0.2, 0.2)
             Try
                 SetConditions(main, 150, 2, False)

@@ -152,10 +152,12 @@ Friend Class Controller
     Implements IDisposable
 
     Public ReadOnly Device As String
+    Public ReadOnly Family As String
     Private ReadOnly sim As Process
 
     Public Sub New(family As String, Optional device As String = "/tmp/bioscontrol-test-tty", Optional limitPulses As Integer = 10000000)
         Me.Device = device
+        Me.Family = family
         sim = Process.Start(New ProcessStartInfo(Path.Combine(StubDir, "stagesim"),
                                                  $"-f {family} -l {limitPulses} {device}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         sim.StandardOutput.ReadLine()
