@@ -52,6 +52,25 @@ Public Class HelpAndLogTests
     End Sub
 
     <Fact>
+    Public Sub FinalizingTheWriterDeletesLogsOlderThanTheAutoDeleteDays()
+        Dim dir = Path.Combine(Path.GetTempPath(), "bioscontrol-old-logs")
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
+        Directory.CreateDirectory(dir)
+        Dim old = Path.Combine(dir, "old.log"), recent = Path.Combine(dir, "recent.log")
+        File.WriteAllText(old, "x")
+        File.WriteAllText(recent, "x")
+        File.SetLastWriteTime(old, Date.Now.AddDays(-8))
+        File.SetLastWriteTime(recent, Date.Now.AddDays(-6))
+        Dim writer As New LogWriter With {.FileDir = dir, .WriteInterval = 10, .AutoDeleteDate = 7}
+        ' The running write task keeps the writer reachable, so the runtime finalizes it at exit;
+        ' the test calls the finalizer as the runtime would.
+        GetType(LogWriter).GetMethod("Finalize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(writer, Nothing)
+        GC.SuppressFinalize(writer)
+        Assert.False(File.Exists(old))
+        Assert.True(File.Exists(recent))
+    End Sub
+
+    <Fact>
     Public Sub DriveLogFlagMakesTheStageClassLogItsCommands()
         Dim dir = Path.Combine(Path.GetTempPath(), "bioscontrol-drive-log")
         If Directory.Exists(dir) Then Directory.Delete(dir, True)

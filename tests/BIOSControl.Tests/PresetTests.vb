@@ -29,6 +29,7 @@ Public Class PresetTests
         Using sim As New Controller("shot")
             Dim main = OpenConnected(sim, "shot")
             Try
+                main.Button_Mark.PerformClick()
                 Dim shapes As New List(Of String), hover As String = Nothing, picks As New List(Of String())
                 Dim ui As New Dialogs(
                     Sub(f)
@@ -59,6 +60,8 @@ Public Class PresetTests
                 Assert.Equal({"A-1", "B-2", "B-3", "B-4", "C-2", "C-3", "C-4"}, picks(1))
                 Assert.Equal(96, picks(2).Length)
                 Assert.Empty(picks(3))
+                Assert.Equal({"1", "0.0000", "0.0000", "N.D"}, main.DGV.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
+                Assert.Equal(1, main.DGV.RowCount)
             Finally
                 CloseMain(main)
             End Try
