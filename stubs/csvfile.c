@@ -4,7 +4,8 @@
  * libcsvFile.so. One list entry per line: number,X,Y,comment. positondata points at the
  * first frmMain.MARK_PARAMETERS.POSITION_PARAMETERS (Integer, Double, Double: 24 bytes),
  * comment at the first byte of COMMENTLENGTH (32) Shift-JIS bytes per entry, cut at the
- * first zero byte. Success is Visual Basic's True (-1), failure 0.
+ * first zero byte. Success is Visual Basic's True (-1), failure 0; a failed read leaves the
+ * caller's arrays and count as they were.
  */
 #define _GNU_SOURCE
 #include <locale.h>
@@ -41,6 +42,20 @@ int Write_csvFile(struct position *positondata, unsigned char *comment, int arra
     return ok ? VB_TRUE : 0;
 }
 
+/* Length of a comment cut to fit a slot with its terminating zero, on a Shift-JIS character
+ * boundary (lead bytes 0x81-0x9F and 0xE0-0xFC begin a two-byte character). */
+static size_t comment_length(const unsigned char *text)
+{
+    size_t n = 0, step;
+
+    for (; text[n]; n += step) {
+        step = ((text[n] >= 0x81 && text[n] <= 0x9F) || (text[n] >= 0xE0 && text[n] <= 0xFC)) && text[n + 1] ? 2 : 1;
+        if (n + step > COMMENTLENGTH - 1)
+            break;
+    }
+    return n;
+}
+
 int Read_csvFile(struct position *positondata, unsigned char *comment, int *arraycount,
                  const char *filepath, int maxdata)
 {
@@ -48,7 +63,11 @@ int Read_csvFile(struct position *positondata, unsigned char *comment, int *arra
     FILE *f = fopen(filepath, "r");
     char line[1024];
     int count = 0, ok = f != NULL;
+    /* Every line is read into these first, so nothing is filled unless the whole file is good. */
+    struct position *entries = calloc((size_t)maxdata + 1, sizeof *entries);
+    unsigned char *text = calloc((size_t)maxdata + 1, COMMENTLENGTH);
 
+    ok = ok && entries && text;
     while (ok && count < maxdata && fgets(line, sizeof line, f)) {
         struct position p;
         int used = 0;
@@ -59,20 +78,20 @@ int Read_csvFile(struct position *positondata, unsigned char *comment, int *arra
             ok = 0;
             break;
         }
-        unsigned char *slot = comment + (size_t)count * COMMENTLENGTH;
-        size_t n = strlen(line + used);
-        if (n > COMMENTLENGTH - 1)
-            n = COMMENTLENGTH - 1;
-        memset(slot, 0, COMMENTLENGTH);
-        memcpy(slot, line + used, n);
-        positondata[count++] = p;
+        unsigned char *rest = (unsigned char *)line + used;
+        memcpy(text + (size_t)count * COMMENTLENGTH, rest, comment_length(rest));
+        entries[count++] = p;
     }
     if (f)
         fclose(f);
     uselocale(old);
     freelocale(c);
-    if (!ok)
-        return 0;
-    *arraycount = count;
-    return VB_TRUE;
+    if (ok) {
+        memcpy(positondata, entries, (size_t)count * sizeof *entries);
+        memcpy(comment, text, (size_t)count * COMMENTLENGTH);
+        *arraycount = count;
+    }
+    free(entries);
+    free(text);
+    return ok ? VB_TRUE : 0;
 }

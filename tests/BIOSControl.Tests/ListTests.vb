@@ -118,28 +118,33 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub SaveAndReadTheListAsCsv()
+    Public Sub SaveAndReadTheListAsCsvAndAFailedReadKeepsTheList()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "bioscontrol-list.csv")
         File.Delete(path)
+        ' 16 double-byte characters fill the 32-byte slot; read back, the slot keeps its zero.
+        Dim full As String = "観察位置観察位置観察位置観察位置"
         Using sim As New Controller("shot")
             Dim main = Open(sim)
             Try
                 MarkAt(main, 0.1, -0.2, 0.25, 0.5, -0.3, 0)
                 main.DGV(3, 0).Value = "X"
-                main.DGV(3, 1).Value = "ウェルA-1"
+                main.DGV(3, 1).Value = full
                 Dim ui As New Dialogs(Dialogs.FilePath(path))
                 ui.Run(Sub() main.Button_SaveList.PerformClick())
                 Assert.Equal(3, File.ReadAllLines(path).Length)
                 main.DGV.SelectAll()
-                File.WriteAllText(path & ".bad", "not a list" & vbCrLf)
+                File.WriteAllText(path & ".bad", "1,1.5,2.5,ok row" & vbCrLf & "x,abc,def,broken" & vbCrLf)
                 ui = New Dialogs(Dialogs.Yes, Dialogs.FilePath(path), Dialogs.FilePath(path & ".bad"))
                 ui.Run(Sub() main.Button_Delete.PerformClick())
                 ui.Run(Sub() main.Button_ReadList.PerformClick())
-                Assert.Equal({"1 0.1000 -0.2000 X", "2 0.2500 0.5000 ウェルA-1", "3 -0.3000 0.0000 N.D"}, Rows(main))
+                Assert.Equal({"1 0.1000 -0.2000 X", "2 0.2500 0.5000 " & full.Substring(0, 15), "3 -0.3000 0.0000 N.D"}, Rows(main))
                 Assert.Equal({"1 0.1000 -0.2000", "2 0.2500 0.5000", "3 -0.3000 0.0000"}, Stored(main))
                 ui.Run(Sub() main.Button_ReadList.PerformClick())
                 Assert.Equal("読込みに失敗しました。", ui.Messages.Last())
                 Assert.Equal(3, main.DGV.RowCount)
+                Current(main, 0)
+                main.Button_GoTo.PerformClick()
+                Assert.True(WaitFor(Function() main.Label_PositionX.Text = "0.1000" AndAlso main.Label_PositionY.Text = "-0.2000" AndAlso Not main.StageControlClass.IsBusy))
             Finally
                 CloseMain(main)
             End Try
@@ -175,18 +180,13 @@ Public Class ListTests
         Using sim As New Controller("shot")
             Dim main = Open(sim)
             Try
-                MarkAt(main, 0.1, 0.3, 0.3, 0.1, 0.2, 0.2)
-                ' The rows are put in the order that sorting by Y gives (Mono's grid raises Sorted
-                ' but does not reorder unbound rows itself); Sorted must bring the positions along.
-                Dim sorted = {1, 2, 0}.Select(Function(r) main.DGV.Rows(r).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value).ToArray()).ToArray()
-                For r = 0 To 2
-                    main.DGV.Rows(r).SetValues(sorted(r))
-                Next
+                ' Mono's grid orders numbers by their whole difference, so the rows lie 1 mm apart.
+                MarkAt(main, 1, 3, 3, 1, 2, 2)
                 main.DGV.Sort(main.DGV.Columns(2), System.ComponentModel.ListSortDirection.Ascending)
-                Assert.Equal({"2 0.3000 0.1000", "3 0.2000 0.2000", "1 0.1000 0.3000"}, Stored(main))
+                Assert.Equal({"2 3.0000 1.0000", "3 2.0000 2.0000", "1 1.0000 3.0000"}, Stored(main))
                 Current(main, 0)
                 main.Button_GoTo.PerformClick()
-                Assert.True(WaitFor(Function() main.Label_PositionX.Text = "0.3000" AndAlso main.Label_PositionY.Text = "0.1000"))
+                Assert.True(WaitFor(Function() main.Label_PositionX.Text = "3.0000" AndAlso main.Label_PositionY.Text = "1.0000"))
             Finally
                 CloseMain(main)
             End Try
