@@ -64,7 +64,6 @@ Partial Class frmPresetConfig
         '
         'Button_AutoTransferList
         '
-        Me.Button_AutoTransferList.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button_AutoTransferList.Font = New System.Drawing.Font("メイリオ", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Button_AutoTransferList.Location = New System.Drawing.Point(420, 257)
         Me.Button_AutoTransferList.Name = "Button_AutoTransferList"

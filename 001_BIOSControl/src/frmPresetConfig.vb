@@ -179,10 +179,11 @@ Public Class frmPresetConfig
 
         '描画範囲の最大・最小座標の計算(PictureBoxの内側を描画範囲とする)
         draw_x_min = 5 * 4
-        ' For the 400x300 picture box the grid spans x 20 to 380 and y 22 to 278.
-        draw_x_max = PictureBox_WellPrateImage.Width - draw_x_min
+        ' The grid spans x 20 to 380 and y 22 to 278 of the designed 400x300 picture box, which
+        ' the pixel table of DrawWellPrate is written for, even where the form is auto-scaled.
+        draw_x_max = 400 - draw_x_min
         draw_y_min = 5 * 4 + 2
-        draw_y_max = PictureBox_WellPrateImage.Height - draw_y_min
+        draw_y_max = 300 - draw_y_min
 
         'ドライブ操作時にフォーマットを設定
         SetDriveValueFormat()
@@ -269,8 +270,7 @@ Public Class frmPresetConfig
 
             result = MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "注意")
 
-            ' The button's DialogResult would close the dialog; it stays open instead.
-            If result <> MsgBoxResult.Yes Then Me.DialogResult = DialogResult.None : Exit Sub
+            If result <> MsgBoxResult.Yes Then Exit Sub
         End If
 
         CreateListDataforWellPrate()
@@ -282,7 +282,6 @@ Public Class frmPresetConfig
             msg = "未選択状態です。" & vbCrLf
             MsgBox(msg, MsgBoxStyle.Exclamation, "注意")
 
-            Me.DialogResult = DialogResult.None
             Exit Sub
 
         End If
@@ -290,6 +289,8 @@ Public Class frmPresetConfig
         msg = "選択したセルの座標情報をリスト登録します。"
         MsgBox(msg, MsgBoxStyle.Information, "お知らせ")
 
+        ' Only a registration that succeeds closes the dialog with OK.
+        Me.DialogResult = DialogResult.OK
         Me.Close()
 
     End Sub
@@ -412,12 +413,13 @@ Public Class frmPresetConfig
             Next
         End If
 
-        ' Entering or leaving drive mode recomputes the centres from the stored plate parameters.
-        ' Drive mode then locks the plate type and parameter boxes, so the wells it drives to stay
-        ' fixed.
+        ' Entering or leaving drive mode stores the plate parameters that the boxes show and
+        ' recomputes the centres from them. Drive mode then locks the plate type and parameter
+        ' boxes, so the wells it drives to stay fixed.
         If mStage.resolution = "0.05" Then
             SetWellPrateParameter50nm()
         End If
+        SetWellPrateParameter()
         SetWellCenterPosition()
         SetEnabledforDriveMode()
 
@@ -825,8 +827,8 @@ Public Class frmPresetConfig
             Dim LabelPitchX As Integer
             ' These pixel pitches repeat, for the 400x300 picture box, the cell pitches that
             ' DrawFrameLine computes. For 96 wells MajorPitch 30 and MinorPitch 32 equal 360/12
-            ' and 256/8. If the picture box is resized, the circles and labels drift off the grid
-            ' unless this table is updated too.
+            ' and 256/8. If the designed size changes, this table and the grid bounds set in the
+            ' Load handler change together.
             Select Case ComboBox_WellPrateType.SelectedIndex
                 Case WellPrateKinds.well_6
                     LabelPitchY = 130

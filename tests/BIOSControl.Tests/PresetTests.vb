@@ -39,8 +39,14 @@ Public Class PresetTests
                             Dim matrix = Field(Of frmPresetConfig.IMAGE_MATRIX_PARAMETERS(,))(d, "ImgMatrix")
                             shapes.Add($"{plate}:{matrix(matrix.GetUpperBound(0), matrix.GetUpperBound(1)).address}")
                         Next
-                        Mouse(d, "OnMouseMove", Centre(d, 7, 11))
+                        ' Centres of drawn circles, from DrawWellPrate's pixel table: P-24 of 384
+                        ' wells (margin 23/25, pitch 15/16, diameter 9), then A-12 of 96 (pitch 30).
+                        d.ComboBox_WellPrateType.Text = "384"
+                        Mouse(d, "OnMouseMove", New Point(23 + 15 * 23 + 4, 25 + 16 * 15 + 4))
                         hover = d.Label_CurrentAddress.Text
+                        d.ComboBox_WellPrateType.Text = "96"
+                        Mouse(d, "OnMouseMove", New Point(23 + 30 * 11 + 12, 25 + 12))
+                        hover &= " " & d.Label_CurrentAddress.Text
                         Click(d, Centre(d, 0, 0))
                         picks.Add(Selected(d))
                         Mouse(d, "OnMouseDown", Centre(d, 1, 1))
@@ -55,7 +61,7 @@ Public Class PresetTests
                     End Sub)
                 ui.Run(Sub() main.Button_Preset.PerformClick())
                 Assert.Equal({"6:B-3", "12:C-4", "24:D-6", "48:F-8", "384:P-24", "96:H-12"}, shapes)
-                Assert.Equal("H-12", hover)
+                Assert.Equal("P-24 A-12", hover)
                 Assert.Equal({"A-1"}, picks(0))
                 Assert.Equal({"A-1", "B-2", "B-3", "B-4", "C-2", "C-3", "C-4"}, picks(1))
                 Assert.Equal(96, picks(2).Length)
@@ -93,20 +99,27 @@ Public Class PresetTests
                         steps.Add($"{d.NTextBox_BasePosX.TextDouble} {d.NTextBox_PitchX.TextDouble}")
                         d.Button_Default.PerformClick()
                         steps.Add($"{d.NTextBox_BasePosX.TextDouble} {d.NTextBox_BasePosY.TextDouble} {d.NTextBox_PitchX.TextDouble}")
+                        ' A closing dialog raises FormClosing; a refused registration must not.
+                        Dim closing As Boolean
+                        AddHandler d.FormClosing, Sub() closing = True
                         d.Button_AutoTransferList.PerformClick()
-                        steps.Add("open " & d.Visible)
+                        steps.Add("closing " & closing)
                         stage.AbsoluteDriveAllMillimeter({0.5, -0.3})
                         at(0.5, -0.3)
                         d.Button_GetCurrentPosition.PerformClick()
                         d.NTextBox_PitchX.TextDouble = 1
                         d.NTextBox_PitchY.TextDouble = 0.5
+                        d.CheckBox_DriveMode.Checked = True
+                        Click(d, Centre(d, 1, 1))
+                        steps.Add("new base " & at(1.5, -0.8))
+                        d.CheckBox_DriveMode.Checked = False
                         Click(d, Centre(d, 0, 0))
                         Click(d, Centre(d, 1, 1))
                         d.Button_AutoTransferList.PerformClick()
                     End Sub, Dialogs.No, Dialogs.Yes, Dialogs.Yes)
                 ui.Run(Sub() main.Button_Preset.PerformClick())
                 Assert.Equal({"drive True", "stopped True True", "0.2 0.1", "-49.5 31.5 9"}, steps.Take(4))
-                Assert.Equal("open True", steps(4))
+                Assert.Equal({"closing False", "new base True"}, steps.Skip(4))
                 Assert.Equal({"リストが既に存在しています。" & vbCrLf & "上書きしてもよろしいですか？", "未選択状態です。" & vbCrLf,
                               "選択したセルの座標情報をリスト登録します。"}, ui.Messages.Skip(2))
                 Dim rows = main.DGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray()
