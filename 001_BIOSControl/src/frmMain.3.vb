@@ -142,7 +142,8 @@ Partial Public Class frmMain
     Private Sub BW_XYStageStatus_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BW_StageStatus.DoWork
         ' Polls about every 10 ms and reports each good read so the labels update on the UI
         ' thread. A failed read counts as an error only while the port is open, so closing the
-        ' port ends polling quietly.
+        ' port ends polling quietly. Each start of polling clears the error of an earlier one.
+        Me.mStage.status_errorstop_flag = False
         While BW_StageStatus.CancellationPending = False
             System.Threading.Thread.Sleep(10)
             If Me.Stage.UpdateStatus() = True Then

@@ -167,8 +167,11 @@ namespace SGLib.FileIO
                 }
             }
 
-            // At process exit the write task no longer runs, so waiting for it would never end.
-            if (!Environment.HasShutdownStarted)
+            // At process exit the write task no longer runs, so what is still queued is written
+            // here; WriteProc returns once the queue is empty, since exitFlag is set.
+            if (Environment.HasShutdownStarted)
+                WriteProc();
+            else
                 writeTask.Wait();
         }
 

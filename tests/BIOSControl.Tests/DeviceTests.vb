@@ -28,6 +28,31 @@ Public Class DeviceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AfterAFailedStatusReadReconnectingBringsTheDisplayBack()
+        Using sim As New Controller("shot", "/dev/ttyUSB91")
+            Dim main = OpenConnected(sim, "shot", "SpeedXY=1000")
+            Try
+                sim.Signal("STOP")
+                Dim ui As New Dialogs()
+                ui.Run(Sub() Assert.True(WaitFor(Function() ui.Messages.Count > 0)))
+                sim.Signal("CONT")
+                ui = New Dialogs(Sub(f)
+                                     Dim d = CType(f, frmStageConfig)
+                                     d.Button_Connect.PerformClick()
+                                     d.Button_Connect.PerformClick()
+                                     d.Button_Cancel.PerformClick()
+                                 End Sub)
+                ui.Run(Sub() main.ToolMenu_DeviceConfig.PerformClick())
+                Assert.True(main.StageControlClass.AbsoluteDriveAllMillimeter({0.3, -0.2}))
+                ui.Run(Sub() Assert.True(WaitFor(Function() main.Label_PositionX.Text = "0.3000" AndAlso main.Label_PositionY.Text = "-0.2000")))
+                Assert.Empty(ui.Messages)
+            Finally
+                CloseMain(main)
+            End Try
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("shot")>
     <InlineData("fc")>

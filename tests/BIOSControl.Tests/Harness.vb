@@ -172,6 +172,11 @@ Friend Class Controller
         End Using
     End Function
 
+    ''' <summary>Sends the stand-in a signal as kill does: "STOP" pauses it, "CONT" resumes it.</summary>
+    Public Sub Signal(name As String)
+        Process.Start("kill", $"-{name} {sim.Id}").WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not sim.HasExited Then sim.Kill()
         sim.WaitForExit()
