@@ -202,13 +202,14 @@ Friend Class ScriptedLine
     Public ReadOnly Received As New Concurrent.ConcurrentQueue(Of String)
     Private ReadOnly replies As New Concurrent.ConcurrentQueue(Of String)
     Private ReadOnly master As Integer
+    Private ReadOnly reader As Threading.Thread
 
     Public Sub New()
         master = posix_openpt(&H102)     ' O_RDWR | O_NOCTTY
         grantpt(master)
         unlockpt(master)
         Device = Runtime.InteropServices.Marshal.PtrToStringAnsi(ptsname(master))
-        Dim reader As New Threading.Thread(AddressOf Answer) With {.IsBackground = True}
+        reader = New Threading.Thread(AddressOf Answer) With {.IsBackground = True}
         reader.Start()
     End Sub
 
@@ -238,6 +239,9 @@ Friend Class ScriptedLine
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' Once the program has closed its end, the reader ends on EIO; waiting for it keeps it from
+        ' reading the next line's terminal when that reuses this descriptor number.
+        reader.Join(2000)
         close(master)
     End Sub
 End Class
