@@ -142,8 +142,7 @@ Partial Public Class frmMain
     Private Sub BW_XYStageStatus_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BW_StageStatus.DoWork
         ' Polls about every 10 ms and reports each good read so the labels update on the UI
         ' thread. A failed read counts as an error only while the port is open, so closing the
-        ' port ends polling quietly. Each start of polling clears the error of an earlier one.
-        Me.mStage.status_errorstop_flag = False
+        ' port ends polling quietly.
         While BW_StageStatus.CancellationPending = False
             System.Threading.Thread.Sleep(10)
             If Me.Stage.UpdateStatus() = True Then
@@ -192,8 +191,12 @@ Partial Public Class frmMain
     ''' <param name="e"></param>
     Private Sub BW_XYStageStatus_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BW_StageStatus.RunWorkerCompleted
         ' A message is shown only when polling stopped on a failed read, not when it was cancelled
-        ' by a disconnect.
-        If Me.mStage.status_errorstop_flag = True Then CreateErrorMessage(Me.Stage.LastErrorMessage)
+        ' by a disconnect. The flag is cleared once the message has been shown, so neither a later
+        ' start of polling nor a copy of mStage taken afterwards (the device dialog's) carries it.
+        If Me.mStage.status_errorstop_flag = True Then
+            CreateErrorMessage(Me.Stage.LastErrorMessage)
+            Me.mStage.status_errorstop_flag = False
+        End If
     End Sub
 #End Region
 #Region "観察"

@@ -41,7 +41,7 @@ Public Class DeviceTests
                                      Dim d = CType(f, frmStageConfig)
                                      d.Button_Connect.PerformClick()
                                      d.Button_Connect.PerformClick()
-                                     d.Button_Cancel.PerformClick()
+                                     d.Button_Fixed.PerformClick()
                                  End Sub)
                 ui.Run(Sub() main.ToolMenu_DeviceConfig.PerformClick())
                 Assert.True(main.StageControlClass.AbsoluteDriveAllMillimeter({0.3, -0.2}))
