@@ -44,6 +44,8 @@ Public Class frmPresetConfig
         End Get
         Set(ByVal Value As frmMain.PRESET_PARAMETERS)
             mPreset = Value
+            ' The dialog edits its own copy of the plates, so only OK carries them back.
+            mPreset.WellPrate = CType(Value.WellPrate.Clone(), frmMain.PRESET_PARAMETERS.WELLPRATE_PARAMETERS())
         End Set
     End Property
     Public Property mMarkParameters As frmMain.MARK_PARAMETERS
@@ -273,11 +275,13 @@ Public Class frmPresetConfig
             If result <> MsgBoxResult.Yes Then Exit Sub
         End If
 
+        Dim list_count As Integer = mPreset.set_pos_count
         CreateListDataforWellPrate()
 
-        ' CreateListDataforWellPrate has already stored the parameters and reset the count by this
-        ' point, even when nothing was selected.
+        ' CreateListDataforWellPrate has already stored the parameters and counted the selection
+        ' by this point; a refused registration keeps the list's count.
         If mPreset.set_pos_count <= 0 Then
+            mPreset.set_pos_count = list_count
 
             msg = "未選択状態です。" & vbCrLf
             MsgBox(msg, MsgBoxStyle.Exclamation, "注意")

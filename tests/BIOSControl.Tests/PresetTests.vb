@@ -57,9 +57,16 @@ Public Class PresetTests
                         picks.Add(Selected(d))
                         d.Button_AllCellFixed.PerformClick()
                         picks.Add(Selected(d))
+                        ' Drive mode stores the boxes in the dialog; Cancel keeps the main window's.
+                        d.NTextBox_BasePosX.TextDouble = 7
+                        d.NTextBox_PitchY.TextDouble = 3
+                        d.CheckBox_DriveMode.Checked = True
                         d.Button_Cancel.PerformClick()
                     End Sub)
+                Dim stored = Function() Field(Of frmMain.PRESET_PARAMETERS)(main, "mPreset").WellPrate(4)
+                Dim before = stored()
                 ui.Run(Sub() main.Button_Preset.PerformClick())
+                Assert.Equal(before, stored())
                 Assert.Equal({"6:B-3", "12:C-4", "24:D-6", "48:F-8", "384:P-24", "96:H-12"}, shapes)
                 Assert.Equal("P-24 A-12", hover)
                 Assert.Equal({"A-1"}, picks(0))
@@ -116,11 +123,13 @@ Public Class PresetTests
                         Click(d, Centre(d, 0, 0))
                         Click(d, Centre(d, 1, 1))
                         d.Button_AutoTransferList.PerformClick()
-                    End Sub, Dialogs.No, Dialogs.Yes, Dialogs.Yes)
+                    End Sub, Dialogs.No, Dialogs.Yes, Dialogs.Yes, Dialogs.Yes, Dialogs.Yes)
                 ui.Run(Sub() main.Button_Preset.PerformClick())
                 Assert.Equal({"drive True", "stopped True True", "0.2 0.1", "-49.5 31.5 9"}, steps.Take(4))
                 Assert.Equal({"closing False", "new base True"}, steps.Skip(4))
-                Assert.Equal({"リストが既に存在しています。" & vbCrLf & "上書きしてもよろしいですか？", "未選択状態です。" & vbCrLf,
+                ' A refused registration keeps the list's count, so the next one asks again.
+                Dim question = "リストが既に存在しています。" & vbCrLf & "上書きしてもよろしいですか？"
+                Assert.Equal({question, "未選択状態です。" & vbCrLf, question,
                               "選択したセルの座標情報をリスト登録します。"}, ui.Messages.Skip(2))
                 Dim rows = main.DGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray()
                 Assert.Equal({"1 0.5000 -0.3000 A-1", "2 1.5000 -0.8000 B-2"}, rows)
