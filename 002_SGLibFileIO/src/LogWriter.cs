@@ -203,9 +203,27 @@ namespace SGLib.FileIO
                         Directory.CreateDirectory(fileDir);
                     }
 
-                    sw = new StreamWriter(fileDir + "\\" + fileName, true, System.Text.Encoding.Default);
-                    sw.Write(tempString);
-                    sw.Close();
+                    try
+                    {
+                        using (sw = new StreamWriter(fileDir + "\\" + fileName, true, System.Text.Encoding.Default))
+                            sw.Write(tempString);
+                    }
+                    catch (IOException)
+                    {
+                        // The file could not be opened or written, for example while another
+                        // process holds it: while the writer runs, the lines go back to the front
+                        // of the queue for the next pass; once it is finalized they are dropped.
+                        if (exitFlag)
+                            return;
+                        lock (lockQueue)
+                        {
+                            var later = writeQueue.ToArray();
+                            writeQueue.Clear();
+                            writeQueue.Enqueue(tempString.Substring(0, tempString.Length - 2));
+                            foreach (var item in later)
+                                writeQueue.Enqueue(item);
+                        }
+                    }
                 }
 
                 Thread.Sleep(writeInterval);

@@ -42,9 +42,14 @@ Public Class HelpAndLogTests
         Dim dir = Path.Combine(Path.GetTempPath(), "bioscontrol-log")
         If Directory.Exists(dir) Then Directory.Delete(dir, True)
         Dim writer As New LogWriter With {.FileDir = dir, .FileNameAddDate = "run", .AddTimeText = True, .WriteInterval = 10}
-        writer.EnqueueString("first line")
-        writer.EnqueueString("second line")
         Dim file = Path.Combine(dir, "run" & Date.Now.ToString("MMdd") & ".log")
+        ' While the disk refuses the write, the line waits for the next pass.
+        Directory.CreateDirectory(dir)
+        Process.Start("ln", $"-s /dev/full {file}").WaitForExit()
+        writer.EnqueueString("first line")
+        Threading.Thread.Sleep(200)
+        IO.File.Delete(file)
+        writer.EnqueueString("second line")
         Assert.True(WaitFor(Function() IO.File.Exists(file) AndAlso IO.File.ReadAllLines(file).Length = 2, 3000))
         Dim lines = IO.File.ReadAllLines(file)
         Assert.Matches("^\[\d{4}/\d\d/\d\d \d\d:\d\d:\d\d\]first line$", lines(0))
