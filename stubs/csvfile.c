@@ -4,7 +4,7 @@
  * libcsvFile.so. One list entry per line: number,X,Y,comment. positondata points at the
  * first frmMain.MARK_PARAMETERS.POSITION_PARAMETERS (Integer, Double, Double: 24 bytes),
  * comment at the first byte of COMMENTLENGTH (32) Shift-JIS bytes per entry, cut at the
- * first zero byte. Success is Visual Basic's True (-1), failure 0; a failed read leaves the
+ * first zero byte. Success is 1, failure 0; a failed read leaves the
  * caller's arrays and count as they were.
  */
 #define _GNU_SOURCE
@@ -14,7 +14,6 @@
 #include <string.h>
 
 #define COMMENTLENGTH 32
-#define VB_TRUE (-1)
 
 struct position {
     int number;
@@ -39,7 +38,7 @@ int Write_csvFile(struct position *positondata, unsigned char *comment, int arra
         ok = 0;
     uselocale(old);
     freelocale(c);
-    return ok ? VB_TRUE : 0;
+    return ok;
 }
 
 /* Length of a comment cut to fit a slot with its terminating zero, on a Shift-JIS character
@@ -93,5 +92,5 @@ int Read_csvFile(struct position *positondata, unsigned char *comment, int *arra
     }
     free(entries);
     free(text);
-    return ok ? VB_TRUE : 0;
+    return ok;
 }

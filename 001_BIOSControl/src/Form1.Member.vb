@@ -74,7 +74,7 @@ Partial Public Class frmMain
         For i = 1 To Me.Stage.AxisNum
             Select Case Me.mStage.resolution
                 Case STAGE_RESOLUTION_DEFAULT
-                    Me.Stage.SetPulseToNanometer(i, STAGE_ACCEL_MSEC_DEFAULT)
+                    Me.Stage.SetPulseToNanometer(i, 100)
                 Case "0.05", "0.01"
                     Me.Stage.SetPulseToNanometer(i, 10)
             End Select
@@ -178,7 +178,7 @@ Partial Public Class frmMain
         End Select
 
         Dim i As Integer
-        For i = 0 To Me.Stage.AxisNum - 1
+        For i = 1 To Me.Stage.AxisNum
             Me.Stage.SetAccelTime(i, mStage.act)
         Next
 
@@ -241,7 +241,8 @@ Partial Public Class frmMain
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetAutoStageStopBits(ByVal stopbits As String) As System.IO.Ports.StopBits
-        ' Accepts "1", "2" and "1.5" as written in the INI file.
+        ' Accepts "1", "2" and "1.5" as written in the INI file; other text reads as One, as in
+        ' StopBitComboBox.
         Select Case stopbits
             Case STAGE_PARITY_DEFAULT
                 Return IO.Ports.StopBits.None
@@ -252,7 +253,7 @@ Partial Public Class frmMain
             Case "1.5"
                 Return IO.Ports.StopBits.OnePointFive
             Case Else
-                Return IO.Ports.StopBits.None
+                Return IO.Ports.StopBits.One
         End Select
     End Function
     ''' <summary>

@@ -158,9 +158,8 @@ Public Class clsFile
         ' The default goes in as text, so a missing key parses back to defaultVal.
         GetPrivateProfileString(strSection, strKey, defaultVal.ToString, sb, sb.Capacity, mstrFilePath & mstrFileName)
 
-        ' If parsing fails, n stays 0 and defaultVal is not used. For example, "abc" returns 0
-        ' even with a default of 5.
-        Integer.TryParse(sb.ToString, n)
+        ' Text that does not parse, such as "abc" or "", also gives defaultVal.
+        If Not Integer.TryParse(sb.ToString, n) Then n = defaultVal
         Return n
 
     End Function
@@ -201,9 +200,9 @@ Public Class clsFile
         sb.Capacity = mnBufSize
         GetPrivateProfileString(strSection, strKey, defaultVal.ToString, sb, sb.Capacity, mstrFilePath & mstrFileName)
 
-        ' Uses the current culture's decimal separator, as SetDbl does. A file written under a
-        ' different separator can read back as 0.
-        Double.TryParse(sb.ToString, n)
+        ' Uses the current culture's decimal separator, as SetDbl does. Text that does not parse,
+        ' such as "" or a file written under a different separator, gives defaultVal.
+        If Not Double.TryParse(sb.ToString, n) Then n = defaultVal
         Return n
 
     End Function
@@ -236,9 +235,10 @@ Public Class clsFile
 
         GetPrivateProfileString(strSection, strKey, deftmp, sb, sb.Capacity, mstrFilePath & mstrFileName)
 
-        ' Only the exact text "0" gives False. Any other text, including "", "false" or "no",
-        ' gives True.
-        If sb.ToString = "0" Then
+        ' "0" and "false" in any case give False and an empty value gives defaultflag. Any other
+        ' text, such as "no", gives True.
+        If sb.ToString = "" Then Return defaultflag
+        If sb.ToString = "0" OrElse String.Equals(sb.ToString, "false", StringComparison.OrdinalIgnoreCase) Then
             Return False
         Else
             Return True
@@ -341,8 +341,9 @@ Public Class clsFile
     End Function
 
     ''' <summary>
-    ''' Major 7 and above, and 6.2 and above, reach no branch that assigns Me.os_ver. The field then
-    ''' keeps its prior value, which is os_xp on a fresh instance, so the path becomes the
+    ''' On Windows, 6.2 and above and major 7 and above take the Vista/7 path under the roaming
+    ''' application data folder. Another platform's version, such as a Linux kernel's under Mono,
+    ''' reaches no branch that assigns Me.os_ver there, so the field keeps os_xp and the path is the
     ''' application directory.
     ''' </summary>
     Public Function SetIniFilePath() As Boolean
@@ -390,8 +391,13 @@ Public Class clsFile
 
                         Case Else
                             'プラットフォームは Windows 8 以降
+                            If os_ver.Platform = PlatformID.Win32NT Then Me.os_ver = OSVersionKind.os_seven
 
                     End Select
+
+                Case Is >= 7
+                    'プラットフォームは Windows 10 以降
+                    If os_ver.Platform = PlatformID.Win32NT Then Me.os_ver = OSVersionKind.os_seven
             End Select
 
             Select Case Me.os_ver
@@ -410,7 +416,7 @@ Public Class clsFile
                     'GetpathだとProgramFilesのため書き込み禁止エラーを起こす
                     '書き込み専用ファイルをProgramFiles以下に入れる階層まで書くとプロジェクトのプロパティで設定を流し込むのは無理だった
                     'ので，SystemAPIは使わず文字列加算にて一時データの保存場所はC:\Users\<user>\AppData\Roaming\<company>\<application>とする
-                    mstrFilePath = "C:\Users\" + Environment.UserName + "\AppData\Roaming\" + _
+                    mstrFilePath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\" + _
                         My.Application.Info.CompanyName + "\" + My.Application.Info.AssemblyName
                     ' Only the Vista/7 branch creates the folder. CreateDirectory also creates any
                     ' missing parent folders.
@@ -481,9 +487,9 @@ Public Class clsFile
     End Function
 
     ''' <summary>
-    ''' Reads one field, ending at a comma or at CR followed by LF, and returns at most 65536
-    ''' characters. At end of stream Read returns -1, Convert.ToChar throws, the reader is closed
-    ''' and False is returned.
+    ''' Reads one field, ending at a comma, at CR followed by LF or at the end of the stream, and
+    ''' returns at most 65536 characters. At end of stream with no characters read, Read returns -1,
+    ''' Convert.ToChar throws, the reader is closed and False is returned.
     ''' </summary>
     Public Function File_Input(ByRef reader As System.IO.StreamReader, _
             ByRef str As String, _
@@ -504,14 +510,15 @@ Public Class clsFile
             For cnt1 = 0 To 65535
 
                 Dim flag As Boolean = False
+                ' The end of the stream also ends a field that has characters.
+                If reader.Peek() = -1 AndAlso ans_str <> "" Then Exit For
                 rd_char = Convert.ToChar(reader.Read())
                 If rd_char = "," Then
                     flag = True
-                ElseIf rd_char = ControlChars.Cr Then
-                    rd_char = Convert.ToChar(reader.Read())
-                    If rd_char = ControlChars.Lf Then
-                        flag = True
-                    End If
+                ElseIf rd_char = ControlChars.Cr AndAlso reader.Peek() = AscW(ControlChars.Lf) Then
+                    ' A CR that no LF follows stays in the field.
+                    reader.Read()
+                    flag = True
                 End If
 
                 If flag Then

@@ -299,7 +299,7 @@ Public Class clsStageAxisSHOT
 
     Public Property MaxStrokeMicrometer As Double 'unit: um
         Get
-            Return CDbl(Me.MaxStrokeNanometer / 1000)
+            Return CDbl(stroke_limit_max) * pulse_to_nm / 1000
         End Get
         Set(value As Double)
             Me.MaxStrokeNanometer = CInt(value * 1000)
@@ -308,7 +308,7 @@ Public Class clsStageAxisSHOT
 
     Public Property MaxStrokeMillimeter As Double 'unit: mm
         Get
-            Return CDbl(Me.MaxStrokeNanometer / 1000000)
+            Return CDbl(stroke_limit_max) * pulse_to_nm / 1000000
         End Get
         Set(value As Double)
             Me.MaxStrokeNanometer = CInt(value * 1000000)
@@ -347,7 +347,7 @@ Public Class clsStageAxisSHOT
 
     Public Property MinStrokeMicrometer As Double 'unit: um
         Get
-            Return CDbl(Me.MinStrokeNanometer / 1000)
+            Return CDbl(stroke_limit_min) * pulse_to_nm / 1000
         End Get
         Set(value As Double)
             Me.MinStrokeNanometer = CInt(value * 1000)
@@ -356,7 +356,7 @@ Public Class clsStageAxisSHOT
 
     Public Property MinStrokeMillimeter As Double 'unit: mm
         Get
-            Return CDbl(Me.MinStrokeNanometer / 1000000)
+            Return CDbl(stroke_limit_min) * pulse_to_nm / 1000000
         End Get
         Set(value As Double)
             Me.MinStrokeNanometer = CInt(value * 1000000)

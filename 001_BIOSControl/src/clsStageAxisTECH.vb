@@ -396,7 +396,7 @@ Public Class clsStageAxisTECH
 	''' <remarks></remarks>
 	Public Property MaxStrokeMicrometer() As Double
 		Get
-			Return MaxStrokeNanometer / 1000
+			Return CDbl(stroke_limit_max) * CType(unit_conversion, Integer) / 1000
 		End Get
 		Set(ByVal value As Double)
 			MaxStrokeNanometer = value * 1000
@@ -411,7 +411,7 @@ Public Class clsStageAxisTECH
 	''' <remarks></remarks>
 	Public Property MaxStrokeMillimeter() As Double
 		Get
-			Return MaxStrokeNanometer / 1000000
+			Return CDbl(stroke_limit_max) * CType(unit_conversion, Integer) / 1000000
 		End Get
 		Set(ByVal value As Double)
 			MaxStrokeNanometer = value * 1000000
@@ -472,7 +472,7 @@ Public Class clsStageAxisTECH
 	''' <remarks></remarks>
 	Public Property MinStrokeMicrometer() As Double
 		Get
-			Return MinStrokeNanometer / 1000
+			Return CDbl(stroke_limit_min) * CType(unit_conversion, Integer) / 1000
 		End Get
 		Set(ByVal value As Double)
 			MinStrokeNanometer = value * 1000
@@ -487,7 +487,7 @@ Public Class clsStageAxisTECH
 	''' <remarks></remarks>
 	Public Property MinStrokeMillimeter() As Double
 		Get
-			Return MinStrokeNanometer / 1000000
+			Return CDbl(stroke_limit_min) * CType(unit_conversion, Integer) / 1000000
 		End Get
 		Set(ByVal value As Double)
 			MinStrokeNanometer = value * 1000000

@@ -299,6 +299,8 @@ Partial Public Class frmMain
             ' A missing manual file surfaces as an exception caught here, not as Start
             ' returning False.
             Call CreateErrorMessage(errInfo.Message)
+        Finally
+            child.Dispose()
         End Try
 
 
@@ -773,8 +775,9 @@ Partial Public Class frmMain
         End Select
 
         ' Polls until the controller reports busy, calling DoEvents on each pass so the
-        ' MouseUp handler can send the stop while this handler is still running. The only
-        ' exits are Stage.IsBusy turning True or UpdateStatus failing.
+        ' MouseUp handler can send the stop while this handler is still running. It also ends
+        ' once the button is released, since a stage that stops at once, as at a stroke limit
+        ' or on a short click, never reports busy.
         Do
             System.Windows.Forms.Application.DoEvents()
             ret = Stage.UpdateStatus()
@@ -783,7 +786,7 @@ Partial Public Class frmMain
                 Exit Sub
             End If
 
-            If Stage.IsBusy Then Exit Do
+            If Stage.IsBusy OrElse Control.MouseButtons = MouseButtons.None Then Exit Do
 
         Loop
 

@@ -70,12 +70,13 @@ Partial Public Class frmMain
                 MsgBox(msg, vbExclamation, "注意")
                 Exit Sub
             End If
-            If Me.BW_Acquire.IsBusy = False Then
-                BW_Acquire.RunWorkerAsync()  '観察開始
-            End If
             Me.InitializeAcquireParameters()
             ' The last grid row is the last target; with 5 rows this is 4.
             Me.mAcquire.final_index = Me.DGV.Rows.Count() - 1
+            ' The worker starts only once the run's parameters are set.
+            If Me.BW_Acquire.IsBusy = False Then
+                BW_Acquire.RunWorkerAsync()  '観察開始
+            End If
             Me.DispAcquireButtonTextChange()
             Me.SetEnabled()
         Else
@@ -124,10 +125,12 @@ Partial Public Class frmMain
                     Case ColumnKinds.Y
                         Me.mMark.Pos(i).Y = CDbl(Val(Me.DGV.Item(c, i).Value))
                     Case ColumnKinds.Comments
-                        Dim str As String = CStr(Me.DGV.Item(c, i).Value)
+                        ' An empty cell formats as "".
+                        Dim str As String = CStr(Me.DGV.Item(c, i).FormattedValue)
                         ' Each row's comment goes into one shared byte buffer, with row i starting
-                        ' at byte i * COMMENTLENGTH.
-                        System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(str, 0, str.Length, Me.mMark.comments, i * COMMENTLENGTH)
+                        ' at byte i * COMMENTLENGTH; a longer comment is cut to its slot.
+                        Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(str)
+                        Array.Copy(bytes, 0, Me.mMark.comments, i * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
                 End Select
             Next
         Next

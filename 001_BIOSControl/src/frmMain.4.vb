@@ -182,7 +182,10 @@ Partial Public Class frmMain
         ' リソースを解放する
         g.Dispose()
 
+        ' The bitmap it replaces is released once the button no longer shows it.
+        Dim oldImage As Image = Button_Acquire.Image
         Button_Acquire.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
@@ -207,8 +210,10 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SetCommentArray(ByVal index As Integer)
-        Dim tmp As String = DGV.Item(ColumnKinds.Comments, index).Value
-        System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(tmp, 0, tmp.Length, mMark.comments, index * COMMENTLENGTH)
+        ' An empty cell formats as "", and a comment longer than its slot is cut to it.
+        Dim tmp As String = DGV.Item(ColumnKinds.Comments, index).FormattedValue
+        Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(tmp)
+        Array.Copy(bytes, 0, mMark.comments, index * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
     End Sub
 
     Private Function RunGoToTarget(ByVal index As Integer) As Boolean
@@ -277,8 +282,9 @@ Partial Public Class frmMain
                     Case ColumnKinds.Y
                         mMark.Pos(index2).Y = Val(DGV.Item(kind, index2).Value)
                     Case ColumnKinds.Comments
-                        Dim tmp As String = DGV.Item(kind, index2).Value
-                        System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(tmp, 0, tmp.Length, mMark.comments, index2 * COMMENTLENGTH)
+                        Dim tmp As String = DGV.Item(kind, index2).FormattedValue
+                        Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(tmp)
+                        Array.Copy(bytes, 0, mMark.comments, index2 * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
                 End Select
             Next
         Next
@@ -335,7 +341,7 @@ Partial Public Class frmMain
                 ' datacount is passed by reference and comes back as the number of entries read.
                 ' MAXDATANUM keeps the read within the array size.
                 Dim ret As Integer = Read_csvFile(mMark.Pos(0), mMark.comments(0), datacount, filename, MAXDATANUM)
-                If Not ret Then
+                If ret = 0 Then
                     Dim msg As String = "読込みに失敗しました。"
                     CreateErrorMessage(msg)
                     Exit Sub
@@ -357,8 +363,8 @@ Partial Public Class frmMain
                             Case ColumnKinds.Comments
                                 Dim tmp As String = System.Text.Encoding.GetEncoding("Shift_JIS").GetString(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
                                 ' The slot is cut at the first zero byte, which ends the comment
-                                ' text.
-                                Dim name As String = Strings.Left(tmp, InStr(tmp, vbNullChar) - 1)
+                                ' text; a full slot has none and is taken whole.
+                                Dim name As String = tmp.Split(ControlChars.NullChar)(0)
                                 DGV.Item(kind, index2).Value = name
                         End Select
                     Next
@@ -386,11 +392,12 @@ Partial Public Class frmMain
                             Case ColumnKinds.Y
                                 mMark.Pos(index2).Y = DGV.Item(kind, index2).Value
                             Case ColumnKinds.Comments
-                                Dim tmp As String = DGV.Item(kind, index2).Value
+                                Dim tmp As String = DGV.Item(kind, index2).FormattedValue
                                 ' The slot is cleared first, so a shorter edited comment leaves no
-                                ' bytes of the one before it.
+                                ' bytes of the one before it; a longer one is cut to the slot.
                                 Array.Clear(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
-                                System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(tmp, 0, tmp.Length, mMark.comments, index2 * COMMENTLENGTH)
+                                Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(tmp)
+                                Array.Copy(bytes, 0, mMark.comments, index2 * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
                         End Select
                     Next
                 Next
@@ -427,7 +434,7 @@ Partial Public Class frmMain
                         DGV.Item(kind, index2).Value = Format(mMark.Pos(index2).Y, mStage.current_position_format_type)
                     Case ColumnKinds.Comments
                         buf = System.Text.Encoding.GetEncoding("Shift-JIS").GetString(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
-                        ret = Strings.Left(buf, InStr(buf, vbNullChar) - 1)
+                        ret = buf.Split(ControlChars.NullChar)(0)
                         DGV.Item(kind, index2).Value = ret
                 End Select
             Next
@@ -486,7 +493,7 @@ Partial Public Class frmMain
         ' and the input boxes show the same number of decimals.
         For index = 1 To Stage.AxisNum
             Select Case Stage.GetPulseToNanometer(index)
-                Case STAGE_ACCEL_MSEC_DEFAULT
+                Case 100
                     mStage.current_position_format_type = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
                     Exit For
                 Case 10
@@ -503,7 +510,7 @@ Partial Public Class frmMain
         ' value.
         For index = 1 To Stage.AxisNum
             Select Case Stage.GetPulseToNanometer(index)
-                Case STAGE_ACCEL_MSEC_DEFAULT
+                Case 100
                     NTextBox_Xstep.MaxDigitSyousuu = 4
                     NTextBox_Ystep.MaxDigitSyousuu = 4
                     NTextBox_Xabs.MaxDigitSyousuu = 4
@@ -545,10 +552,11 @@ Partial Public Class frmMain
         If totalrowcount > 0 Then
             Dim index As Integer = DGV.CurrentRow.Index
             If index = 0 Then
+                ' A single row is also the last one, with no row below it.
                 Button_ListUp.Enabled = False
-                Button_ListDown.Enabled = True
+                Button_ListDown.Enabled = totalrowcount > 1
                 Button_GoToReturn.Enabled = False
-                Button_GoToAdvance.Enabled = True
+                Button_GoToAdvance.Enabled = totalrowcount > 1
             ElseIf index = totalrowcount - 1 Then
                 Button_ListUp.Enabled = True
                 Button_ListDown.Enabled = False

@@ -517,6 +517,12 @@ Public Class frmPresetConfig
         Next
         '-----------------------------------------
 
+        ' A point outside the grid, such as in the label margin, is on no well.
+        If (check_x < draw_x_min) Or (draw_x_max < check_x) Or (check_y < draw_y_min) Or (draw_y_max < check_y) Then
+            PictureBox_WellPrateImage.Refresh()
+            Exit Sub
+        End If
+
         If mouse_down_x = e.X And mouse_down_y = e.Y Then
             If drivemode_flag Then
                 ImgMatrix(u_y, u_x).goto_flag = Not ImgMatrix(u_y, u_x).goto_flag
@@ -622,23 +628,23 @@ Public Class frmPresetConfig
                 Next
                 '-----------------------------------------
 
-            End If
-
-            ' Each move rebuilds the selection from the snapshot taken at MouseDown. Wells between
-            ' the start and end wells, compared by left/top, are inverted, and all others return
-            ' to their snapshot state. Shrinking the drag therefore restores wells it had just
-            ' inverted.
-            For i = 0 To well_num_y - 1
-                For j = 0 To well_num_x - 1
-                    If ((ImgMatrix(i, j).left < ImgMatrix(min_u_y, min_u_x).left) Or (ImgMatrix(i, j).top < ImgMatrix(min_u_y, min_u_x).top)) Then
-                        ImgMatrix(i, j).fixed_flag = WellFixedFlag(i, j)
-                    ElseIf (ImgMatrix(i, j).left > ImgMatrix(max_u_y, max_u_x).left) Or (ImgMatrix(i, j).top > ImgMatrix(max_u_y, max_u_x).top) Then
-                        ImgMatrix(i, j).fixed_flag = WellFixedFlag(i, j)
-                    Else
-                        ImgMatrix(i, j).fixed_flag = Not (WellFixedFlag(i, j))
-                    End If
+                ' Each move rebuilds the selection from the snapshot taken at MouseDown. Wells between
+                ' the start and end wells, compared by left/top, are inverted, and all others return
+                ' to their snapshot state. Shrinking the drag therefore restores wells it had just
+                ' inverted.
+                For i = 0 To well_num_y - 1
+                    For j = 0 To well_num_x - 1
+                        If ((ImgMatrix(i, j).left < ImgMatrix(min_u_y, min_u_x).left) Or (ImgMatrix(i, j).top < ImgMatrix(min_u_y, min_u_x).top)) Then
+                            ImgMatrix(i, j).fixed_flag = WellFixedFlag(i, j)
+                        ElseIf (ImgMatrix(i, j).left > ImgMatrix(max_u_y, max_u_x).left) Or (ImgMatrix(i, j).top > ImgMatrix(max_u_y, max_u_x).top) Then
+                            ImgMatrix(i, j).fixed_flag = WellFixedFlag(i, j)
+                        Else
+                            ImgMatrix(i, j).fixed_flag = Not (WellFixedFlag(i, j))
+                        End If
+                    Next
                 Next
-            Next
+
+            End If
 
         Else
 
@@ -1234,6 +1240,7 @@ Public Class frmPresetConfig
         colorBrushStartButtonClicked.GammaCorrection = True
         g.FillRectangle(colorBrushStartButtonClicked, g.VisibleClipBounds)
         colorBrushStartButtonClicked.Dispose()
+        g.Dispose()
         Button_AllCellFixed.Image = colorStartButtonImage
         '----------------------------------------------------------------------
         If allwell_fixed_flag Then
@@ -1286,7 +1293,10 @@ Public Class frmPresetConfig
             Button_EMStop.BackColor = Color.FromKnownColor(KnownColor.Control)
         End If
         g.Dispose()
+        ' The bitmap it replaces is released once the button no longer shows it.
+        Dim oldImage As Image = Button_EMStop.Image
         Button_EMStop.Image = colorStartButtonImage
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
     Private Sub TrimMinmumValue(ByRef value As Double)

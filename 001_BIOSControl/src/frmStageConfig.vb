@@ -295,11 +295,11 @@ Public Class frmStageConfig
         'ソフトリミットの設定範囲を検出
         SetSoftLimitValueFormat()
 
-        'リミットの最小単位に応じて、値を一括更新
-        If mStage.resolution = "0.05" Then SetSoftLimit50nm()
-
         ''ソフトリミットの値を表示
         DispSoftLimit()
+
+        'リミットの最小単位に応じて、値を一括更新
+        If mStage.resolution = "0.05" Then SetSoftLimit50nm()
 
         If Stage IsNot Nothing Then
             SetStageSerialPortParamEnabled(Stage.IsOpen)

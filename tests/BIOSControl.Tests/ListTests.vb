@@ -38,6 +38,13 @@ Public Class ListTests
                 ui.Run(Sub() main.Button_Mark.PerformClick())
                 Assert.Equal(frmMain.MAXDATANUM, main.DGV.RowCount)
                 Assert.StartsWith("登録上限数", Assert.Single(ui.Messages))
+                ' Rows without a comment, and one longer than its slot in the last row, are stored
+                ' when a row is deleted: the long one is cut to its slot.
+                main.DGV(3, frmMain.MAXDATANUM - 1).Value = New String("x"c, 40)
+                Current(main, 0)
+                main.Button_Delete.PerformClick()
+                Dim comments = Field(Of frmMain.MARK_PARAMETERS)(main, "mMark").comments
+                Assert.Equal(New String("x"c, frmMain.COMMENTLENGTH), Text.Encoding.ASCII.GetString(comments, (frmMain.MAXDATANUM - 2) * frmMain.COMMENTLENGTH, frmMain.COMMENTLENGTH))
             Finally
                 CloseMain(main)
             End Try
@@ -164,11 +171,11 @@ Public Class ListTests
         Next
         sjis.GetBytes("B-12", 0, 4, comments, 0)
         sjis.GetBytes("観察位置", 0, 4, comments, frmMain.COMMENTLENGTH)
-        Assert.Equal(-1, frmMain.Write_csvFile(pos(0), comments(0), 3, path, False))
+        Assert.Equal(1, frmMain.Write_csvFile(pos(0), comments(0), 3, path, False))
         Dim back(4) As frmMain.MARK_PARAMETERS.POSITION_PARAMETERS
         Dim backComments(5 * frmMain.COMMENTLENGTH - 1) As Byte
         Dim count As Integer
-        Assert.Equal(-1, frmMain.Read_csvFile(back(0), backComments(0), count, path, 5))
+        Assert.Equal(1, frmMain.Read_csvFile(back(0), backComments(0), count, path, 5))
         Assert.Equal(3, count)
         Assert.Equal(pos, back)
         Assert.Equal(comments, backComments)

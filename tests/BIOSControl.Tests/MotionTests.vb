@@ -134,6 +134,15 @@ Public Class MotionTests
                 Raise(main.Button_XmYm, "OnMouseDown", press)
                 AssertAt(main, -1, -1)
                 Assert.Equal(Color.Gold, main.Label_LimitX.BackColor)
+                ' At the limit the stage never reports busy, and a released press still returns;
+                ' should it hang, pausing the stand-in ends it with a status error.
+                Dim ui As New Dialogs()
+                Using guard As New Timer With {.Interval = 3000}
+                    AddHandler guard.Tick, Sub() sim.Signal("STOP")
+                    guard.Start()
+                    ui.Run(Sub() Raise(main.Button_XmYm, "OnMouseDown", press))
+                End Using
+                Assert.Empty(ui.Messages)
             Finally
                 CloseMain(main)
             End Try

@@ -48,6 +48,8 @@ Public Class PresetTests
                         Mouse(d, "OnMouseMove", New Point(23 + 30 * 11 + 12, 25 + 12))
                         hover &= " " & d.Label_CurrentAddress.Text
                         Click(d, Centre(d, 0, 0))
+                        ' A click in the row labels' margin is on no well.
+                        Click(d, New Point(Field(Of Integer)(d, "draw_x_min") - 5, Centre(d, 2, 0).Y))
                         picks.Add(Selected(d))
                         Mouse(d, "OnMouseDown", Centre(d, 1, 1))
                         Mouse(d, "OnMouseMove", Centre(d, 2, 3))
@@ -61,6 +63,10 @@ Public Class PresetTests
                         d.NTextBox_BasePosX.TextDouble = 7
                         d.NTextBox_PitchY.TextDouble = 3
                         d.CheckBox_DriveMode.Checked = True
+                        ' In drive mode a drag selects nothing.
+                        Mouse(d, "OnMouseDown", Centre(d, 1, 1))
+                        Mouse(d, "OnMouseMove", Centre(d, 2, 3))
+                        picks.Add(Selected(d))
                         d.Button_Cancel.PerformClick()
                     End Sub)
                 Dim stored = Function() Field(Of frmMain.PRESET_PARAMETERS)(main, "mPreset").WellPrate(4)
@@ -73,6 +79,7 @@ Public Class PresetTests
                 Assert.Equal({"A-1", "B-2", "B-3", "B-4", "C-2", "C-3", "C-4"}, picks(1))
                 Assert.Equal(96, picks(2).Length)
                 Assert.Empty(picks(3))
+                Assert.Empty(picks(4))
                 Assert.Equal({"1", "0.0000", "0.0000", "N.D"}, main.DGV.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
                 Assert.Equal(1, main.DGV.RowCount)
             Finally

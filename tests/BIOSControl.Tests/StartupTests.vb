@@ -55,11 +55,12 @@ Public Class StartupTests
     Public Sub AutoConnectInitialisesTheControllerAndPollsItsStatus(family As String, model As String)
         Using sim As New Controller(family)
             WriteIni("AutoConnectFlag=1", "DeviceName=" & model, "COMPortName=" & sim.Device,
-                     "SpeedXY=2000", "AccelAndDeceleTimes=200", "SoftLimit_Max_Y=30")
+                     "SpeedXY=2000", "AccelAndDeceleTimes=200", "SoftLimit_Max_Y=30", "StopBits=")
             Dim main = OpenMain()
             Try
                 Dim stage = main.StageControlClass
                 Assert.True(stage.IsOpen)
+                Assert.Equal(IO.Ports.StopBits.One, stage.StopBits)
                 Assert.Equal(20000, stage.GetSpeedPulse(1))
                 Assert.Equal(200, stage.GetAccelTime(2))
                 Assert.Equal(30.0, stage.GetStrokeLimitMaxMillimeter(2))
@@ -68,6 +69,18 @@ Public Class StartupTests
             Finally
                 CloseMain(main)
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFieldAtTheEndOfAFileIsRead()
+        Dim file As New clsFile
+        Dim field As String = "", message As String = ""
+        Using reader As New StreamReader(New MemoryStream(Text.Encoding.ASCII.GetBytes("a,last")))
+            Assert.True(file.File_Input(reader, field, message))
+            Assert.True(file.File_Input(reader, field, message))
+            Assert.Equal("last", field)
+            Assert.False(file.File_Input(reader, field, message))
         End Using
     End Sub
 End Class

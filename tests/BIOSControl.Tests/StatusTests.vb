@@ -57,6 +57,9 @@ Public Class StatusTests
     Public Sub APositionOnTheStrokeLimitIsASoftLimit(family As String)
         Using line As New ScriptedLine()
             Dim stage = Connect(family, line)
+            ' The default limits, 99999999 pulses of 100 nm, read without overflow.
+            Assert.Equal(9999.9999, stage.GetStrokeLimitMaxMillimeter(1), 6)
+            Assert.Equal(-9999999.9, stage.GetStrokeLimitMinMicrometer(2), 3)
             stage.SetStrokeLimitMaxPulse(1, 5000)
             stage.SetStrokeLimitMinPulse(2, -3000)
             line.Reply(Reply(family, 5000, -3000, "N"c, "N"c, "R"c))
