@@ -43,12 +43,13 @@ Public Class HelpAndLogTests
         If Directory.Exists(dir) Then Directory.Delete(dir, True)
         Dim writer As New LogWriter With {.FileDir = dir, .FileNameAddDate = "run", .AddTimeText = True, .WriteInterval = 10}
         Dim file = Path.Combine(dir, "run" & Date.Now.ToString("MMdd") & ".log")
-        ' While the disk refuses the write, the line waits for the next pass.
+        ' While another handle holds the file, the line waits for the next pass. The writer's
+        ' first pass comes after its default interval of 1 s.
         Directory.CreateDirectory(dir)
-        Process.Start("ln", $"-s /dev/full {file}").WaitForExit()
-        writer.EnqueueString("first line")
-        Threading.Thread.Sleep(200)
-        IO.File.Delete(file)
+        Using hold As New FileStream(file, FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+            writer.EnqueueString("first line")
+            Threading.Thread.Sleep(1500)
+        End Using
         writer.EnqueueString("second line")
         Assert.True(WaitFor(Function() IO.File.Exists(file) AndAlso IO.File.ReadAllLines(file).Length = 2, 3000))
         Dim lines = IO.File.ReadAllLines(file)
