@@ -118,7 +118,9 @@ namespace SGLib.FileIO
                 DEFAULT_WRITE_INTERVAL = 1000;
                 DEFAULT_AUTO_DELETE_DATE = 7;
 
-                writeTask = new Task(WriteProc);
+                // The write loop runs for the writer's whole life, so it gets a thread of its own
+                // rather than holding one of the thread pool's, which BackgroundWorker also uses.
+                writeTask = new Task(WriteProc, TaskCreationOptions.LongRunning);
                 writeQueue = new Queue<string>();
                 lockQueue = new object();
                 fileDir = Application.StartupPath + "\\log";
