@@ -125,12 +125,9 @@ Partial Public Class frmMain
                     Case ColumnKinds.Y
                         Me.mMark.Pos(i).Y = CDbl(Val(Me.DGV.Item(c, i).Value))
                     Case ColumnKinds.Comments
-                        ' An empty cell formats as "".
-                        Dim str As String = CStr(Me.DGV.Item(c, i).FormattedValue)
                         ' Each row's comment goes into one shared byte buffer, with row i starting
-                        ' at byte i * COMMENTLENGTH; a longer comment is cut to its slot.
-                        Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(str)
-                        Array.Copy(bytes, 0, Me.mMark.comments, i * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
+                        ' at byte i * COMMENTLENGTH.
+                        Call SetCommentArray(i)
                 End Select
             Next
         Next

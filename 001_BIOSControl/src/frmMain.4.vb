@@ -282,9 +282,7 @@ Partial Public Class frmMain
                     Case ColumnKinds.Y
                         mMark.Pos(index2).Y = Val(DGV.Item(kind, index2).Value)
                     Case ColumnKinds.Comments
-                        Dim tmp As String = DGV.Item(kind, index2).FormattedValue
-                        Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(tmp)
-                        Array.Copy(bytes, 0, mMark.comments, index2 * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
+                        SetCommentArray(index2)
                 End Select
             Next
         Next
@@ -392,12 +390,10 @@ Partial Public Class frmMain
                             Case ColumnKinds.Y
                                 mMark.Pos(index2).Y = DGV.Item(kind, index2).Value
                             Case ColumnKinds.Comments
-                                Dim tmp As String = DGV.Item(kind, index2).FormattedValue
                                 ' The slot is cleared first, so a shorter edited comment leaves no
-                                ' bytes of the one before it; a longer one is cut to the slot.
+                                ' bytes of the one before it.
                                 Array.Clear(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
-                                Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(tmp)
-                                Array.Copy(bytes, 0, mMark.comments, index2 * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
+                                SetCommentArray(index2)
                         End Select
                     Next
                 Next
