@@ -251,11 +251,11 @@ Partial Class frmMain
         Me.Label_PositionY.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Label_PositionY.Font = New System.Drawing.Font("メイリオ", 12.5!)
         Me.Label_PositionY.ForeColor = System.Drawing.Color.White
-        Me.Label_PositionY.Location = New System.Drawing.Point(COMMENTLENGTH, 48)
+        Me.Label_PositionY.Location = New System.Drawing.Point(32, 48)
         Me.Label_PositionY.Name = "Label_PositionY"
         Me.Label_PositionY.Size = New System.Drawing.Size(120, 25)
         Me.Label_PositionY.TabIndex = 3
-        Me.Label_PositionY.Text = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
+        Me.Label_PositionY.Text = "0.0000"
         Me.Label_PositionY.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'Label_PositionX
@@ -264,11 +264,11 @@ Partial Class frmMain
         Me.Label_PositionX.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Label_PositionX.Font = New System.Drawing.Font("メイリオ", 12.5!)
         Me.Label_PositionX.ForeColor = System.Drawing.Color.White
-        Me.Label_PositionX.Location = New System.Drawing.Point(COMMENTLENGTH, 20)
+        Me.Label_PositionX.Location = New System.Drawing.Point(32, 20)
         Me.Label_PositionX.Name = "Label_PositionX"
         Me.Label_PositionX.Size = New System.Drawing.Size(120, 25)
         Me.Label_PositionX.TabIndex = 2
-        Me.Label_PositionX.Text = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
+        Me.Label_PositionX.Text = "0.0000"
         Me.Label_PositionX.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'Label1
@@ -446,7 +446,7 @@ Partial Class frmMain
         Me.NTextBox_Yabs.Name = "NTextBox_Yabs"
         Me.NTextBox_Yabs.Size = New System.Drawing.Size(70, 24)
         Me.NTextBox_Yabs.TabIndex = 8
-        Me.NTextBox_Yabs.Text = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
+        Me.NTextBox_Yabs.Text = "0.0000"
         Me.NTextBox_Yabs.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.NTextBox_Yabs.TextDouble = 0
         Me.NTextBox_Yabs.TextInt = 0
@@ -462,7 +462,7 @@ Partial Class frmMain
         Me.NTextBox_Xabs.Name = "NTextBox_Xabs"
         Me.NTextBox_Xabs.Size = New System.Drawing.Size(70, 24)
         Me.NTextBox_Xabs.TabIndex = 7
-        Me.NTextBox_Xabs.Text = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
+        Me.NTextBox_Xabs.Text = "0.0000"
         Me.NTextBox_Xabs.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.NTextBox_Xabs.TextDouble = 0
         Me.NTextBox_Xabs.TextInt = 0
@@ -567,7 +567,7 @@ Partial Class frmMain
         Me.NTextBox_Ystep.Name = "NTextBox_Ystep"
         Me.NTextBox_Ystep.Size = New System.Drawing.Size(70, 24)
         Me.NTextBox_Ystep.TabIndex = 1
-        Me.NTextBox_Ystep.Text = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
+        Me.NTextBox_Ystep.Text = "0.0000"
         Me.NTextBox_Ystep.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.NTextBox_Ystep.TextDouble = 0
         Me.NTextBox_Ystep.TextInt = 0
@@ -583,7 +583,7 @@ Partial Class frmMain
         Me.NTextBox_Xstep.Name = "NTextBox_Xstep"
         Me.NTextBox_Xstep.Size = New System.Drawing.Size(70, 23)
         Me.NTextBox_Xstep.TabIndex = 0
-        Me.NTextBox_Xstep.Text = STAGE_CURRENTPOS_DISPFORMAT_DEFAULT
+        Me.NTextBox_Xstep.Text = "0.0000"
         Me.NTextBox_Xstep.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.NTextBox_Xstep.TextDouble = 0
         Me.NTextBox_Xstep.TextInt = 0

@@ -119,13 +119,13 @@ Partial Public Class frmMain
     ''' is 1-based and state goes back to GoToTarget. sw_interval must already exist.
     ''' </summary>
     Private Sub InitializeAcquireParameters()
-        mAcquire.current_index = 0
-        mAcquire.final_index = 0
-        mAcquire.current_run_counter = 1
-        mAcquire.errorstop_flag = False
-        mAcquire.userstop_flag = False
-        mAcquire.complete_flag = False
-        mAcquire.state = AcquireState.GoToTarget
+        mAcquire.current_index = ACQUIRE_CURRENT_INDEX_DEFAULT
+        mAcquire.final_index = ACQUIRE_FINAL_INDEX_DEFAULT
+        mAcquire.current_run_counter = ACQUIRE_RUN_CURRENT_COUNTER_DEFAULT
+        mAcquire.errorstop_flag = ACQUIRE_ERROR_FLAG_DEFAULT
+        mAcquire.userstop_flag = ACQUIRE_USERSTOP_FLAG_DEFAULT
+        mAcquire.complete_flag = ACQUIRE_COMPLETE_FLAG_DEFAULT
+        mAcquire.state = ACQUIRE_STATE_DEFAULT
         sw_interval.Reset()
     End Sub
 

@@ -38,22 +38,22 @@ Partial Public Class frmMain
 
         ' Set in the constructor, before Load runs, so the acquisition state is defined even
         ' when Load exits early.
-        mAcquire.state = AcquireState.GoToTarget
-        mAcquire.interval = 0
-        mAcquire.run_count = 1
-        mAcquire.infinite_flag = False
-        mAcquire.current_run_counter = 1
-        mAcquire.errorstop_flag = False
-        mAcquire.userstop_flag = False
-        mAcquire.complete_flag = False
+        mAcquire.state = ACQUIRE_STATE_DEFAULT
+        mAcquire.interval = ACQUIRE_INTERVAL_DEFAULT
+        mAcquire.run_count = ACQUIRE_RUN_COUNT_DEFAULT
+        mAcquire.infinite_flag = ACQUIRE_INFINITE_FLAG_DEFAULT
+        mAcquire.current_run_counter = ACQUIRE_RUN_CURRENT_COUNTER_DEFAULT
+        mAcquire.errorstop_flag = ACQUIRE_ERROR_FLAG_DEFAULT
+        mAcquire.userstop_flag = ACQUIRE_USERSTOP_FLAG_DEFAULT
+        mAcquire.complete_flag = ACQUIRE_COMPLETE_FLAG_DEFAULT
 
-        mAcquire.current_index = 0
-        mAcquire.final_index = 0
+        mAcquire.current_index = ACQUIRE_CURRENT_INDEX_DEFAULT
+        mAcquire.final_index = ACQUIRE_FINAL_INDEX_DEFAULT
 
-        mAcquire.error_message = ""
+        mAcquire.error_message = ACQUIRE_ERROR_MESSAGE_DEFAULT
 
         mPreset.wellprate_type = PRESET_WELLPRATE_TYPE_DEFAULT
-        mPreset.set_pos_count = 0
+        mPreset.set_pos_count = PRESET_SET_POSITION_COUNT
 
     End Sub
 
@@ -77,15 +77,15 @@ Partial Public Class frmMain
         ' exits early.
         mStage.controller_model = STAGE_CONTROLLER_MODEL_DEFAULT
 
-        mStage.auto_connect_flag = False
+        mStage.auto_connect_flag = STAGE_ISAUTOCONNECT_FLAG_DEFAULT
 
         mStage.com.port_name = STAGE_COMPORT_NAME_DEFAULT
         mStage.com.baud_rate = STAGE_BAUDRATE_DEFAULT
-        mStage.com.write_timeout = 500
-        mStage.com.read_timeout = 500
-        mStage.com.data_bit = 8
+        mStage.com.write_timeout = STAGE_WRITETIMEOUT_MSEC_DEFAULT
+        mStage.com.read_timeout = STAGE_READTIMEOUT_MSEC_DEFAULT
+        mStage.com.data_bit = STAGE_DATABITS_DEFAULT
         mStage.com.parity = STAGE_PARITY_DEFAULT
-        mStage.com.stop_bit = "1"
+        mStage.com.stop_bit = STAGE_STOPBITS_DEFAULT
         mStage.com.handshake = STAGE_HANDSHAKING_DEFAULT
         mStage.com.delimiter = STAGE_DELIMITER_DEFAULT
 
@@ -101,7 +101,7 @@ Partial Public Class frmMain
 
         mStage.speed_XY = STAGE_SPEED_XY_DEFAULT
 
-        mStage.status_errorstop_flag = False
+        mStage.status_errorstop_flag = STAGE_STATUS_ERRORSTOP_FLAG_DEFAULT
 
     End Sub
 #End Region
@@ -290,7 +290,7 @@ Partial Public Class frmMain
 
             If child.Start Then
                 ' プロセス起動完了を待つ
-                Threading.Thread.Sleep(STAGE_SPEED_XY_DEFAULT)
+                Threading.Thread.Sleep(3000)
             Else
                 Call CreateErrorMessage("マニュアルが開けませんでした。")
             End If

@@ -244,7 +244,7 @@ Partial Public Class frmMain
         ' Accepts "1", "2" and "1.5" as written in the INI file; other text reads as One, as in
         ' StopBitComboBox.
         Select Case stopbits
-            Case STAGE_PARITY_DEFAULT
+            Case "None"
                 Return IO.Ports.StopBits.None
             Case "1"
                 Return IO.Ports.StopBits.One
@@ -267,7 +267,7 @@ Partial Public Class frmMain
         Select Case handshake
             Case STAGE_HANDSHAKING_DEFAULT
                 Return IO.Ports.Handshake.RequestToSend
-            Case STAGE_PARITY_DEFAULT
+            Case "None"
                 Return IO.Ports.Handshake.None
             Case "Software"
                 Return IO.Ports.Handshake.XOnXOff

@@ -1092,12 +1092,12 @@ Public Class frmPresetConfig
                     ' counter*32. mMark.Pos and mMark.comments must be large enough for every
                     ' selected well; for 384 wells that is 384 entries and 12288 bytes. The slot
                     ' is cleared first, so no bytes of an earlier, longer comment stay behind.
-                    Array.Clear(mMark.comments, counter * 32, 32)
+                    Array.Clear(mMark.comments, counter * frmMain.COMMENTLENGTH, frmMain.COMMENTLENGTH)
                     ascii.GetBytes(address, _
                                      0, _
                                        address.Length, _
                                         mMark.comments, _
-                                        counter * 32)
+                                        counter * frmMain.COMMENTLENGTH)
 
                     counter = counter + 1
 
