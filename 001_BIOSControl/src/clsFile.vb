@@ -90,7 +90,7 @@ Public Class clsFile
     ''--------------------------
     Public Function GetStr(ByVal strSection As String, ByVal strKey As String) As String
         '引数が3個の場合（例外）
-        Return CStr(GetStr(strSection, strKey, mstrErrString))
+        Return GetStr(strSection, strKey, mstrErrString)
     End Function
 
     ''--------------------------
@@ -105,7 +105,7 @@ Public Class clsFile
     ''--------------------------
     Public Function GetStr(ByVal strSection As String, _
     ByVal strKey As String, _
-    ByVal defaultVal As String)
+    ByVal defaultVal As String) As String
 
 
         Dim sb As System.Text.StringBuilder
@@ -131,7 +131,7 @@ Public Class clsFile
     Public Function GetInt(ByVal strSection As String, _
     ByVal strKey As String) As Integer
 
-        Return CInt(GetInt(strSection, strKey, 0))
+        Return GetInt(strSection, strKey, 0)
 
     End Function
 
@@ -175,7 +175,7 @@ Public Class clsFile
     Public Function GetDbl(ByVal strSection As String, _
     ByVal strKey As String) As Double
 
-        Return CDbl(GetDbl(strSection, strKey, 0))
+        Return GetDbl(strSection, strKey, 0)
 
     End Function
 
@@ -219,7 +219,7 @@ Public Class clsFile
     ''--------------------------
     Public Function GetBool(ByVal strSection As String, _
         ByVal strKey As String, _
-        ByVal defaultflag As Boolean)
+        ByVal defaultflag As Boolean) As Boolean
         Dim sb As System.Text.StringBuilder
         Dim deftmp As String
 
@@ -262,11 +262,9 @@ Public Class clsFile
         ByVal strValue As String) As Boolean
 
 
-        Dim ret As Boolean
 
         '　API関数
-        ret = CBool(WritePrivateProfileString(strSection, strKey, strValue, mstrFilePath & mstrFileName))
-        Return ret
+        Return CBool(WritePrivateProfileString(strSection, strKey, strValue, mstrFilePath & mstrFileName))
 
     End Function
     ''--------------------------
@@ -283,12 +281,8 @@ Public Class clsFile
         ByVal nValue As Integer) As Boolean
 
 
-        Dim ret As Boolean
 
-        ret = CBool(WritePrivateProfileString(strSection, strKey, nValue.ToString(), mstrFilePath & mstrFileName))
-
-
-        Return ret
+        Return CBool(WritePrivateProfileString(strSection, strKey, nValue.ToString(), mstrFilePath & mstrFileName))
 
     End Function
     ''--------------------------
@@ -304,11 +298,9 @@ Public Class clsFile
         ByVal strKey As String, _
         ByVal dValue As Double) As Boolean
 
-        Dim ret As Boolean
 
         '　API関数
-        ret = CBool(WritePrivateProfileString(strSection, strKey, dValue.ToString(), mstrFilePath & mstrFileName))
-        Return ret
+        Return CBool(WritePrivateProfileString(strSection, strKey, dValue.ToString(), mstrFilePath & mstrFileName))
 
     End Function
     ''--------------------------
@@ -325,7 +317,6 @@ Public Class clsFile
         ByVal flag As Boolean) As Boolean
 
 
-        Dim ret As Boolean
 
         Dim value As String
 
@@ -335,8 +326,7 @@ Public Class clsFile
             value = "0"
         End If
 
-        ret = CBool(WritePrivateProfileString(strSection, strKey, value, mstrFilePath & mstrFileName))
-        Return ret
+        Return CBool(WritePrivateProfileString(strSection, strKey, value, mstrFilePath & mstrFileName))
 
     End Function
 

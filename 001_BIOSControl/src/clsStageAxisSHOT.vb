@@ -4,26 +4,26 @@
 ''' pulse_to_deg.
 ''' </summary>
 Public Class clsStageAxisSHOT
-    Public Const POSITION_PULSE_DEFAULT As Integer = CInt(0) 'Default current position
-    Public Const FULLSTEP_MICROMETER_DEFAULT As Double = CDbl(2.0) 'Default full step value (um)
+    Public Const POSITION_PULSE_DEFAULT As Integer = 0 'Default current position
+    Public Const FULLSTEP_MICROMETER_DEFAULT As Double = 2.0 'Default full step value (um)
     ''' <summary>
     ''' 360 / 72000 = 0.005 degree per full step.
     ''' </summary>
-    Public Const FULLSTEP_DEGREE_DEFAULT As Double = CDbl(360.0 / 72000.0) 'Default full step value (degree)
+    Public Const FULLSTEP_DEGREE_DEFAULT As Double = 360.0 / 72000.0 'Default full step value (degree)
     Public Const DIVISION_NUMBER_DEFAULT As clsStageAxisSHOT.DivisionNum = DivisionNum.Div20 'Default resolution (number of divisions)
     ''' <summary>
     ''' Equals FULLSTEP_MICROMETER_DEFAULT divided by DIVISION_NUMBER_DEFAULT: 2 um / 20 = 0.1 um =
     ''' 100 nm per pulse.
     ''' </summary>
-    Public Const PULSE_TO_NANOMETER_DEFAULT As Integer = CInt(100) 'Default pulse-nanometer transformation constant (nanometer / pulse)
-    Public Const PULSE_TO_DEGREE_DEFAULT As Double = CDbl(0.0025) 'Default pulse-degree transformation constant (degree / pulse)
+    Public Const PULSE_TO_NANOMETER_DEFAULT As Integer = 100 'Default pulse-nanometer transformation constant (nanometer / pulse)
+    Public Const PULSE_TO_DEGREE_DEFAULT As Double = 0.0025 'Default pulse-degree transformation constant (degree / pulse)
     Public Const LIMIT_STATE_DEFAULT As clsStageAxisSHOT.AxisLimitState = AxisLimitState.LimitState_None  'Default motor memory output
-    Public Const SPEED_FAST_DEFAULT As Integer = CInt(30000)
-    Public Const SPEED_SLOW_DEFAULT As Integer = CInt(15000)
-    Public Const SPEED_ACT_DEFAULT As Integer = CInt(100)
-    Public Const STROKE_LIMIT_MAX_DEFAULT As Integer = CInt(99999999)
-    Public Const STROKE_LIMIT_MIN_DEFAULT As Integer = CInt(-99999999)
-    Public Const OFFSET_MORIGIN_DEFAULT As Integer = CInt(0)
+    Public Const SPEED_FAST_DEFAULT As Integer = 30000
+    Public Const SPEED_SLOW_DEFAULT As Integer = 15000
+    Public Const SPEED_ACT_DEFAULT As Integer = 100
+    Public Const STROKE_LIMIT_MAX_DEFAULT As Integer = 99999999
+    Public Const STROKE_LIMIT_MIN_DEFAULT As Integer = -99999999
+    Public Const OFFSET_MORIGIN_DEFAULT As Integer = 0
 
     Public Enum AxisLimitState
         LimitState_None = 0
@@ -120,7 +120,7 @@ Public Class clsStageAxisSHOT
     Public Property PositionMicrometer As Double 'unit: um
         Get
             ' Uses floating division, so fractions are kept: 15 pulses * 100 = 1500 nm = 1.5 um.
-            Return CDbl(PositionNanometer / 1000)
+            Return PositionNanometer / 1000
         End Get
         Set(value As Double)
             ' Rounds twice, first to whole nm and then to whole pulses: 1.23456 um gives 1235 nm,
@@ -164,7 +164,7 @@ Public Class clsStageAxisSHOT
     End Property
     Public Property PulseToMicrometer As Double 'unit: um
         Get
-            Return CDbl(Me.pulse_to_nm / 1000)
+            Return Me.pulse_to_nm / 1000
         End Get
         Set(value As Double)
             ' Rounds to whole nm per pulse: 0.1234 um is stored as 123 nm.
@@ -174,7 +174,7 @@ Public Class clsStageAxisSHOT
 
     Public Property PulseToMillimeter As Double 'unit: mm
         Get
-            Return CDbl(Me.pulse_to_nm / 1000000)
+            Return Me.pulse_to_nm / 1000000
         End Get
         Set(value As Double)
             Me.pulse_to_nm = CInt(value * 1000000)
@@ -226,7 +226,7 @@ Public Class clsStageAxisSHOT
 
     Public Property SpeedFastMicrometer As Double 'unit: um
         Get
-            Return CDbl(Me.SpeedFastNanometer / 1000)
+            Return Me.SpeedFastNanometer / 1000
         End Get
         Set(value As Double)
             Me.SpeedFastNanometer = CInt(value * 1000)
@@ -395,7 +395,7 @@ Public Class clsStageAxisSHOT
 
     Public Property OffsetMoriginMicrometer As Double 'unit: um
         Get
-            Return CDbl(Me.OffsetMoriginNanometer / 1000)
+            Return Me.OffsetMoriginNanometer / 1000
         End Get
         Set(value As Double)
             Me.OffsetMoriginNanometer = CInt(value * 1000)
@@ -404,7 +404,7 @@ Public Class clsStageAxisSHOT
 
     Public Property OffsetMoriginMillimeter As Double 'unit: mm
         Get
-            Return CDbl(Me.OffsetMoriginNanometer / 1000000)
+            Return Me.OffsetMoriginNanometer / 1000000
         End Get
         Set(value As Double)
             Me.OffsetMoriginNanometer = CInt(value * 1000000)

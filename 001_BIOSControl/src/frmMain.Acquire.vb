@@ -121,9 +121,9 @@ Partial Public Class frmMain
                     Case ColumnKinds.X
                         ' Val reads the leading number and gives 0 when there is none; "12.5mm"
                         ' gives 12.5.
-                        Me.mMark.Pos(i).X = CDbl(Val(Me.DGV.Item(c, i).Value))
+                        Me.mMark.Pos(i).X = Val(Me.DGV.Item(c, i).Value)
                     Case ColumnKinds.Y
-                        Me.mMark.Pos(i).Y = CDbl(Val(Me.DGV.Item(c, i).Value))
+                        Me.mMark.Pos(i).Y = Val(Me.DGV.Item(c, i).Value)
                     Case ColumnKinds.Comments
                         ' Each row's comment goes into one shared byte buffer, with row i starting
                         ' at byte i * COMMENTLENGTH.

@@ -202,8 +202,8 @@ Partial Public Class frmMain
         If Me.Stage.IsOpen = False Then
             Me.Stage.PortName = mStage.com.port_name
             Me.Stage.BaudRate = CInt(mStage.com.baud_rate)
-            Me.Stage.WriteTimeOut = CInt(mStage.com.write_timeout)
-            Me.Stage.ReadTimeOut = CInt(mStage.com.read_timeout)
+            Me.Stage.WriteTimeOut = mStage.com.write_timeout
+            Me.Stage.ReadTimeOut = mStage.com.read_timeout
             Me.Stage.DataBits = CInt(mStage.com.data_bit)
             Me.Stage.Parity = GetAutoStageParity(mStage.com.parity)
             Me.Stage.StopBits = GetAutoStageStopBits(mStage.com.stop_bit)
