@@ -1,5 +1,5 @@
 Imports System.Math
-Imports LogWriter
+Imports SGLib.FileIO
 
 ''' <summary>
 ''' Settings for one axis, stored in pulses. Every nanometre, micrometre, millimetre and degree

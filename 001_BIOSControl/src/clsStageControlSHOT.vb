@@ -1533,10 +1533,10 @@ Public Class clsStageControlSHOT
                 Dim errcom As String = ""
 
                 Dim startdirect As String
-                Dim targett As Integer = TrimStrokeLimitPulse(axisnum, target)
+                Dim newtargetpos As Integer = TrimStrokeLimitPulse(axisnum, target)
 
                 ' Only a positive target gets "+"; zero is sent as "-P0".
-                If targett > 0 Then
+                If newtargetpos > 0 Then
                     startdirect = "+"c
                 Else
                     startdirect = "-"c
@@ -1550,7 +1550,7 @@ Public Class clsStageControlSHOT
                     + axisnum.ToString _
                     + startdirect _
                     + "P" _
-                    + Math.Abs(targett).ToString
+                    + Math.Abs(newtargetpos).ToString
 
                 comports.WriteLine(sendstr)
 
@@ -1625,8 +1625,6 @@ Public Class clsStageControlSHOT
     Public Overrides Function AbsoluteDriveAllPulse(ByVal target() As Integer) As Boolean
         SyncLock lock_communication
             Try
-                Dim targett As Integer
-
                 Dim startdirect(axis_count - 1) As String
                 Dim pitch(axis_count - 1) As Integer
 
@@ -1636,8 +1634,7 @@ Public Class clsStageControlSHOT
                 ' target must have at least axis_count entries, and extra entries are ignored.
                 ' Each axis is clamped by its own stroke range, with i as the 1-based axis number.
                 For i As Integer = 1 To axis_count
-                    targett = target(i - 1)
-                    pitch(i - 1) = TrimStrokeLimitPulse(i, targett)
+                    pitch(i - 1) = TrimStrokeLimitPulse(i, target(i - 1))
                 Next
 
                 For i As Integer = 0 To axis_count - 1
@@ -2072,7 +2069,7 @@ Public Class clsStageControlSHOT
 
         SyncLock lock_communication
             Try
-                Dim strt0 As String
+                Dim startdirect As String
                 Dim rectemp As String = ""
                 Dim errcom As String = ""
                 Dim movepulse0 As Integer
@@ -2084,9 +2081,9 @@ Public Class clsStageControlSHOT
                 movepulse1 = TrimStrokeLimitPulse(2, GetPositionPulse(2) + move_y)
 
                 If movepulse0 > 0 Then
-                    strt0 = "+"c
+                    startdirect = "+"c
                 Else
-                    strt0 = "-"c
+                    startdirect = "-"c
                 End If
 
                 If movepulse1 > 0 Then
@@ -2101,7 +2098,7 @@ Public Class clsStageControlSHOT
                 ' Example: cached positions 100 and 0 with moves 50 and -30 give "K:W+P150-P30".
                 Dim sendstr As String = _
                     "K:W" _
-                    + strt0 _
+                    + startdirect _
                     + "P" _
                     + Math.Abs(movepulse0).ToString _
                     + errcom _

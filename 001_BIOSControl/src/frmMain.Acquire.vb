@@ -92,7 +92,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub dataGridViewTextBox_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles DGV.KeyDown
+    Private Sub DGV_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles DGV.KeyDown
         ' Delete removes the selected rows; Escape only clears the selection.
         Select Case e.KeyData
             Case Keys.Delete
@@ -106,7 +106,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub DataGridView_Sorted(sender As Object, e As System.EventArgs) Handles DGV.Sorted
+    Private Sub DGV_Sorted(sender As Object, e As System.EventArgs) Handles DGV.Sorted
         ' Rebuilds mMark in the grid's new row order, so mMark.Pos(i) and row i refer to the same
         ' position. Acquisition moves to mMark.Pos(current_index) and highlights row
         ' current_index, so the two must stay aligned.
@@ -139,7 +139,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_XYStageStatus_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BW_StageStatus.DoWork
+    Private Sub BW_StageStatus_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BW_StageStatus.DoWork
         ' Polls about every 10 ms and reports each good read so the labels update on the UI
         ' thread. A failed read counts as an error only while the port is open, so closing the
         ' port ends polling quietly.
@@ -159,7 +159,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_XYStageStatus_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BW_StageStatus.ProgressChanged
+    Private Sub BW_StageStatus_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BW_StageStatus.ProgressChanged
         ' Runs on the UI thread through ReportProgress, so the form's labels can be set here.
         Me.Label_PositionX.Text = Format(Stage.GetPositionMillimeter(Axis.X), mStage.current_position_format_type)
         Me.Label_PositionY.Text = Format(Stage.GetPositionMillimeter(Axis.Y), mStage.current_position_format_type)
@@ -189,7 +189,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub BW_XYStageStatus_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BW_StageStatus.RunWorkerCompleted
+    Private Sub BW_StageStatus_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BW_StageStatus.RunWorkerCompleted
         ' A message is shown only when polling stopped on a failed read, not when it was cancelled
         ' by a disconnect. The flag is cleared once the message has been shown, so neither a later
         ' start of polling nor a copy of mStage taken afterwards (the device dialog's) carries it.

@@ -262,7 +262,7 @@ Partial Public Class frmMain
     ' 備考：
     '       なし
     '
-    Private Sub HelpMenu_UsersGuide_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenu_UsersManual.Click
+    Private Sub HelpMenu_UsersManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenu_UsersManual.Click
 
         Dim filePath As String
         Dim errInfo As System.Exception

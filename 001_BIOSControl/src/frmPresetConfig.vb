@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports System.Drawing.Drawing2D
 Imports System.Text
 
-Imports LogWriter.LogWriter
+Imports SGLib.FileIO
 
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 
@@ -1086,14 +1086,14 @@ Public Class frmPresetConfig
 
                     address = ImgMatrix(i, j).address
 
-                    Dim ascii As System.Text.Encoding = _
+                    Dim sjis As System.Text.Encoding = _
                         System.Text.Encoding.GetEncoding("Shift-JIS")
                     ' Each address gets a 32-byte slot in mMark.comments, at byte offset
                     ' counter*32. mMark.Pos and mMark.comments must be large enough for every
                     ' selected well; for 384 wells that is 384 entries and 12288 bytes. The slot
                     ' is cleared first, so no bytes of an earlier, longer comment stay behind.
                     Array.Clear(mMark.comments, counter * frmMain.COMMENTLENGTH, frmMain.COMMENTLENGTH)
-                    ascii.GetBytes(address, _
+                    sjis.GetBytes(address, _
                                      0, _
                                        address.Length, _
                                         mMark.comments, _
