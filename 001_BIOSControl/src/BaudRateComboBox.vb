@@ -46,8 +46,8 @@ Public Class BaudRateComboBox
 
 		Dim ConstBaudRate As Integer() = {2400, 4800, 9600, 19200, 38400}
 
-		For action As Integer = 0 To ConstBaudRate.Count - 1 Step 1
-			Me.Items.Add(ConstBaudRate(action).ToString)
+		For index As Integer = 0 To ConstBaudRate.Count - 1 Step 1
+			Me.Items.Add(ConstBaudRate(index).ToString)
 		Next
 
 		If currentSelectedIndex < Me.Items.Count Then

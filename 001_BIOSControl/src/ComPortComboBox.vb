@@ -26,10 +26,10 @@ Public Class ComPortComboBox
 			' Sorting numbers rather than strings puts COM2 before COM10; a name that is not "COM"
 			' plus digits, such as a device path, is listed as it is.
 			Dim portNumbers As Integer() = New Integer(portNames.Count - 1) {}
-			For action As Integer = 0 To portNames.Count - 1
-				If Not Integer.TryParse(portNames(action).Replace("COM", String.Empty), portNumbers(action)) Then
-					Me.Items.Add(portNames(action))
-					portNumbers(action) = -1
+			For index As Integer = 0 To portNames.Count - 1
+				If Not Integer.TryParse(portNames(index).Replace("COM", String.Empty), portNumbers(index)) Then
+					Me.Items.Add(portNames(index))
+					portNumbers(index) = -1
 				End If
 			Next
 

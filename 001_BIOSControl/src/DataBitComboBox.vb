@@ -43,8 +43,8 @@ Public Class DataBitComboBox
 
 		Dim ConstDataBits As Integer() = {5, 6, 7, 8}
 
-		For action As Integer = 0 To ConstDataBits.Count - 1 Step 1
-			Me.Items.Add(ConstDataBits(action).ToString)
+		For index As Integer = 0 To ConstDataBits.Count - 1 Step 1
+			Me.Items.Add(ConstDataBits(index).ToString)
 		Next
 
 		If currentSelectedIndex < Me.Items.Count Then

@@ -42,8 +42,8 @@ Public Class DelimiterComboBox
 
 		Dim ConstDelimitor As String() = {"CRLF", "CR", "LF"}
 
-		For action As Integer = 0 To ConstDelimitor.Count - 1 Step 1
-			Me.Items.Add(ConstDelimitor(action))
+		For index As Integer = 0 To ConstDelimitor.Count - 1 Step 1
+			Me.Items.Add(ConstDelimitor(index))
 		Next
 
 		' Reapplied by position, so reordering ConstDelimitor would change which delimiter the

@@ -43,8 +43,8 @@ Public Class HandshakeComboBox
 
 		Dim ConstHandshake As String() = {"Hardware", "None", "Software"}
 
-		For action As Integer = 0 To ConstHandshake.Count - 1 Step 1
-			Me.Items.Add(ConstHandshake(action).ToString)
+		For index As Integer = 0 To ConstHandshake.Count - 1 Step 1
+			Me.Items.Add(ConstHandshake(index).ToString)
 		Next
 
 		' Reapplied by position, so the index keeps its meaning only while ConstHandshake keeps

@@ -269,11 +269,11 @@ Public Class clsStageControlSHOT
             Case "GIP-101"
                 axis_count = 1
             Case CONTROLLER_MODEL_DEFAULT
-                axis_count = 2
+                axis_count = AXIS_COUNT_DEFAULT
             Case "SHOT-304GS"
                 axis_count = 4
             Case Else
-                axis_count = 2
+                axis_count = AXIS_COUNT_DEFAULT
         End Select
         For i As Integer = 0 To axis_count - 1
             axis.Add(New clsStageAxisSHOT())
@@ -281,8 +281,8 @@ Public Class clsStageControlSHOT
 
         'ローカル変数の初期化
         busy_flag = False
-        send_command = ""
-        recieve_command = ""
+        send_command = SEND_COMMAND_DEFAULT
+        recieve_command = RECIEVE_COMMAND_DEFAULT
         last_errormessage = ""
 
         'コントロール変数の初期化

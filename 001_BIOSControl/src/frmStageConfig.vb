@@ -63,7 +63,7 @@ Public Class frmStageConfig
 #End Region
 
 #Region "ロード処理"
-    Private Sub Fm_HardwareConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Fm_StageConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'ハードウェア情報表示
         DispParameter()
     End Sub
