@@ -1008,30 +1008,30 @@ Partial Public Class frmMain
         ' mMark, not from the row count: for rows numbered 1, 2, 5 the new row gets 6. The
         ' first row gets 1.
         If dgvRowCount > 1 Then
-            DGV.Item(0, dgvRowLastIndex).Value = mMark.Pos(dgvRowLastIndex - 1).number + 1
+            DGV.Item(ColumnKinds.Number, dgvRowLastIndex).Value = mMark.Pos(dgvRowLastIndex - 1).number + 1
         Else
-            DGV.Item(0, dgvRowLastIndex).Value = dgvRowCount
+            DGV.Item(ColumnKinds.Number, dgvRowLastIndex).Value = dgvRowCount
         End If
 
 
         ' Positions are stored as text formatted with current_position_format_type, and
         ' mMark.Pos X and Y are read back from these cells. The list therefore keeps the
         ' displayed precision, not the raw controller value.
-        DGV.Item(1, dgvRowLastIndex).Value = Format(Stage.GetPositionMillimeter(1), mStage.current_position_format_type)
-        DGV.Item(2, dgvRowLastIndex).Value = Format(Stage.GetPositionMillimeter(2), mStage.current_position_format_type)
+        DGV.Item(ColumnKinds.X, dgvRowLastIndex).Value = Format(Stage.GetPositionMillimeter(1), mStage.current_position_format_type)
+        DGV.Item(ColumnKinds.Y, dgvRowLastIndex).Value = Format(Stage.GetPositionMillimeter(2), mStage.current_position_format_type)
 
         ' この時点ではコメントは未設定
         ' DataGridViewの値をもとにコメントを取得する必要有り
-        DGV.Item(3, dgvRowLastIndex).Value = "N.D"
+        DGV.Item(ColumnKinds.Comments, dgvRowLastIndex).Value = "N.D"
 
         ' 座標取得後、リストに格納
-        mMark.Pos(dgvRowLastIndex).number = DGV.Item(0, dgvRowLastIndex).Value
-        mMark.Pos(dgvRowLastIndex).X = DGV.Item(1, dgvRowLastIndex).Value
-        mMark.Pos(dgvRowLastIndex).Y = DGV.Item(2, dgvRowLastIndex).Value
+        mMark.Pos(dgvRowLastIndex).number = DGV.Item(ColumnKinds.Number, dgvRowLastIndex).Value
+        mMark.Pos(dgvRowLastIndex).X = DGV.Item(ColumnKinds.X, dgvRowLastIndex).Value
+        mMark.Pos(dgvRowLastIndex).Y = DGV.Item(ColumnKinds.Y, dgvRowLastIndex).Value
         Call SetCommentArray(dgvRowLastIndex)
 
         ' Making the new row current lets GoTo, ListUp and ListDown act on it straight away.
-        DGV.CurrentCell = DGV.Item(0, dgvRowLastIndex)
+        DGV.CurrentCell = DGV.Item(ColumnKinds.Number, dgvRowLastIndex)
 
     End Sub
 #End Region
