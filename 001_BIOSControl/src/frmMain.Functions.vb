@@ -210,9 +210,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SetCommentArray(ByVal index As Integer)
-        ' An empty cell formats as "", and a comment longer than its slot is cut to it.
+        ' An empty cell formats as "", and a comment longer than its slot is cut to it. The slot is
+        ' cleared first, so a shorter comment leaves no bytes of the one before it.
         Dim tmp As String = DGV.Item(ColumnKinds.Comments, index).FormattedValue
         Dim bytes As Byte() = System.Text.Encoding.GetEncoding("Shift-JIS").GetBytes(tmp)
+        Array.Clear(mMark.comments, index * COMMENTLENGTH, COMMENTLENGTH)
         Array.Copy(bytes, 0, mMark.comments, index * COMMENTLENGTH, Math.Min(bytes.Length, COMMENTLENGTH))
     End Sub
 
@@ -346,27 +348,7 @@ Partial Public Class frmMain
                 End If
                 ' The grid is cleared only after the read has reported success.
                 ClearAllDataGridViewData()          ' データグリッドビューのデータをクリア
-                For index1 = 0 To datacount - 1     ' リストの要素数分、データグリッドビューに行を追加
-                    DGV.Rows.Add()
-                Next
-                For index2 = 0 To datacount - 1     ' リストの各行に以下をそれぞれ処理する
-                    For Each kind As ColumnKinds In [Enum].GetValues(GetType(ColumnKinds))
-                        Select Case kind
-                            Case ColumnKinds.Number
-                                DGV.Item(kind, index2).Value = mMark.Pos(index2).number
-                            Case ColumnKinds.X
-                                DGV.Item(kind, index2).Value = Format(mMark.Pos(index2).X, mStage.current_position_format_type)
-                            Case ColumnKinds.Y
-                                DGV.Item(kind, index2).Value = Format(mMark.Pos(index2).Y, mStage.current_position_format_type)
-                            Case ColumnKinds.Comments
-                                Dim tmp As String = System.Text.Encoding.GetEncoding("Shift_JIS").GetString(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
-                                ' The slot is cut at the first zero byte, which ends the comment
-                                ' text; a full slot has none and is taken whole.
-                                Dim name As String = tmp.Split(ControlChars.NullChar)(0)
-                                DGV.Item(kind, index2).Value = name
-                        End Select
-                    Next
-                Next
+                DispPresetListData(datacount)
             End If
         End Using
     End Sub
@@ -390,9 +372,6 @@ Partial Public Class frmMain
                             Case ColumnKinds.Y
                                 mMark.Pos(index2).Y = DGV.Item(kind, index2).Value
                             Case ColumnKinds.Comments
-                                ' The slot is cleared first, so a shorter edited comment leaves no
-                                ' bytes of the one before it.
-                                Array.Clear(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
                                 SetCommentArray(index2)
                         End Select
                     Next
@@ -430,6 +409,8 @@ Partial Public Class frmMain
                         DGV.Item(kind, index2).Value = Format(mMark.Pos(index2).Y, mStage.current_position_format_type)
                     Case ColumnKinds.Comments
                         buf = System.Text.Encoding.GetEncoding("Shift-JIS").GetString(mMark.comments, index2 * COMMENTLENGTH, COMMENTLENGTH)
+                        ' The slot is cut at the first zero byte, which ends the comment text;
+                        ' a full slot has none and is taken whole.
                         ret = buf.Split(ControlChars.NullChar)(0)
                         DGV.Item(kind, index2).Value = ret
                 End Select
